@@ -47,6 +47,7 @@ Partial Public Class HostLink_
 
         Dim BitSay As Integer
         Dim BitSay_, AlanAdı As String
+        Dim GenericErrStr As String
 
         QueryNo = 1
         Acılıs()
