@@ -313,7 +313,7 @@ Multiple:
         If col = 7 Then HostLink_1.Value_(row) = DataGridView1.Rows(row).Cells(7).Value 'Set tag value
     End Sub
 
-    Private Sub HostLink_1_Connected_(ByVal sender As Object, ByVal Status As Boolean)
+    Private Sub HostLink_1_Connected_(ByVal sender As Object, ByVal Status As Boolean) Handles HostLink_1.Connected_
         TextBox1.Text = Status
         If Status = False Then
             Button7.Enabled = True
@@ -333,29 +333,29 @@ Multiple:
 
     End Sub
 
-    Private Sub HostLink_1_TimeOut_(ByVal sender As Object, ByVal StationName As String)
+    Private Sub HostLink_1_TimeOut_(ByVal sender As Object, ByVal StationName As String) Handles HostLink_1.TimeOut_
         ' A timeout on one station drops the whole connection, not just that station.
         HostLink_1.Connect_ = False
         MsgBox(StationName + " Timeout")
     End Sub
 
-    Private Sub HostLink_1_GenericErr_(ByVal sender As Object, ByVal Message As String)
+    Private Sub HostLink_1_GenericErr_(ByVal sender As Object, ByVal Message As String) Handles HostLink_1.GenericErr_
         MsgBox(Message.ToString)
     End Sub
 
-    Private Sub HostLink_1_ReadErr_(ByVal sender As Object, ByVal TagId As UInt32)
+    Private Sub HostLink_1_ReadErr_(ByVal sender As Object, ByVal TagId As UInt32) Handles HostLink_1.ReadErr_
         ' Tag ids with no matching grid row are ignored. With an empty grid, RowCount - 1 is -1,
         ' so every id exits here.
         If TagId > DataGridView1.RowCount - 1 Then Exit Sub
         DataGridView1.Rows(TagId).DefaultCellStyle.BackColor = Color.Salmon
     End Sub
 
-    Private Sub HostLink_1_SetErr_(ByVal sender As Object, ByVal TagId As UInt32)
+    Private Sub HostLink_1_SetErr_(ByVal sender As Object, ByVal TagId As UInt32) Handles HostLink_1.SetErr_
         If TagId > DataGridView1.RowCount - 1 Then Exit Sub
         DataGridView1.Rows(TagId).DefaultCellStyle.BackColor = Color.Salmon
     End Sub
 
-    Private Sub HostLink_1_ReadValue_(ByVal sender As Object, ByVal TagId As UInt32, ByVal Value As String)
+    Private Sub HostLink_1_ReadValue_(ByVal sender As Object, ByVal TagId As UInt32, ByVal Value As String) Handles HostLink_1.ReadValue_
         If TagId > DataGridView1.RowCount - 1 Then Exit Sub
         ' Column 6 is the ReadValue column.
         DataGridView1.Rows(TagId).Cells(6).Value = Value

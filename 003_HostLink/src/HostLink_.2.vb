@@ -63,7 +63,7 @@ Partial Public Class HostLink_
         If SelectNode = 2 Then GroupGotur(TreeView1.SelectedNode.Text)
         HataKontrol()
 
-        ' An empty tag table returns here without raising GenericErr.
+        ' An empty tag table returns here without raising GenericErr_.
         If DataGridView2.RowCount - 1 < 0 Then Exit Sub
 
         For m = 0 To DataGridView2.RowCount - 1
@@ -230,7 +230,7 @@ L0:
 L2:
         GenericErrStr = "Tag list empty! First of all creating Tag."
 L1:
-        RaiseEvent GenericErr(Me, GenericErrStr)
+        RaiseEvent GenericErr_(Me, GenericErrStr)
         ConFault = True
         CommErr = True
 

@@ -73,6 +73,7 @@ Partial Public Class HostLink_
         ' PollSyc_ grows by 10 per tick and is compared with PollTime. The clamp keeps it bounded
         ' while polling is held off.
         If PollSyc_ > 10100 Then PollSyc_ = 10100 'Timer overflow prevualent
+        If SerialPort1.BytesToRead > 0 Then TimeOutSyc = False 'bytes waiting, as SerialPort1_DataReceived would (Mono never raises it)
         If TimeOutCnt <> -1 Then
             QueryCnt = QueryCnt + 1
             ' After 60000 ticks with TimeOutCnt not -1, the link is closed.

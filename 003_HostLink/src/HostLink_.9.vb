@@ -339,9 +339,9 @@ Partial Public Class HostLink_
 
     Private Sub SaveAs_Click(sender As Object, _
             e As EventArgs) Handles SaveAs.Click
-        ' An empty tree is reported through GenericErr and nothing is written.
+        ' An empty tree is reported through GenericErr_ and nothing is written.
         If TreeView1.Nodes.Count = 0 Then
-            RaiseEvent GenericErr(Me, "Project is empty!")
+            RaiseEvent GenericErr_(Me, "Project is empty!")
             Exit Sub
         End If
 
@@ -354,7 +354,7 @@ Partial Public Class HostLink_
     Private Sub SaveButton_Click(sender As Object, _
             e As EventArgs) Handles SaveButton.Click
         If TreeView1.Nodes.Count = 0 Then
-            RaiseEvent GenericErr(Me, "Project is empty!")
+            RaiseEvent GenericErr_(Me, "Project is empty!")
             Exit Sub
         End If
 
@@ -484,8 +484,8 @@ Partial Public Class HostLink_
 
             П.Close()
         Catch Ex As Exception
-            ' Save errors are reported through GenericErr instead of being thrown.
-            RaiseEvent GenericErr(Me, "File Save Error:" + Ex.Message)
+            ' Save errors are reported through GenericErr_ instead of being thrown.
+            RaiseEvent GenericErr_(Me, "File Save Error:" + Ex.Message)
         End Try
     End Sub
 

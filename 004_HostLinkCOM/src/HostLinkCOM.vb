@@ -458,9 +458,7 @@ Partial Public Class HostLinkCOM
 
     Public Function TagListErr_() As Object
 
-        HostLink_1.TagListErr_()
-
-        Return True
+        Return HostLink_1.TagListErr_()
     End Function
 
     Public Sub NotAvailableTagName(ByVal TagName As String)
