@@ -466,7 +466,7 @@ DoÄŸruDeÄŸil:
 
             IlkOkumaSatır = k + 1
             Say = 0
-            IlkOkuma = IlkSatır(IlkOkumaSatır)
+            If IlkOkumaSatır < DataGridView2.RowCount Then IlkOkuma = IlkSatır(IlkOkumaSatır)
 DoÄŸru:
 
         Next

@@ -206,7 +206,7 @@ Hata: SendHata()
                 address = "0" & address
             Loop Until address.Length = 4
         End If
-        SendQuery = "@" & Query(0) & Query(1) & "W" & Query(3) & address
+        SendQuery = "@" & Me.Query(0) & Me.Query(1) & "W" & Me.Query(3) & address
 
         Byt = New Byte() {0, 0, 0, 0}
 

@@ -1,0 +1,82 @@
+''' <summary>
+''' End to end against the stand-in PLC: one project of two groups and tags of all ten value
+''' types, read and written over Host Link (serial) and FINS (UDP).
+''' </summary>
+Public Class LinkTests
+
+    Private Shared ReadOnly Tags As String() = {
+        "DM 100¶Tag_1¶Usigned int16", "DM 101¶Tag_2¶Signed int16", "DM 102¶Tag_3¶Bcd", "DM 103¶Tag_4¶Date",
+        "DMD 104¶Tag_5¶Usigned int32", "DMD 106¶Tag_6¶Signed int32", "DMD 108¶Tag_7¶Long Bcd",
+        "DMD 110¶Tag_8¶Floatpoint", "DMD 112¶Tag_9¶Time Of Day",
+        "IR 10.00¶Tag_10¶Boolean", "IR 10.05¶Tag_11¶Boolean", "HR 5¶Tag_12¶Usigned int16"}
+
+    Private Shared ReadOnly DateText As String = New DateTime(1990, 1, 1).AddDays(8192).ToShortDateString()
+
+    Friend Shared Function Project(ByVal network As String) As String
+        Dim lines As New List(Of String) From {"D¶1¶1¶1¶1¶1¶1¶", "A¶" & network, "B¶Station 1'0,2", "C¶Group 1'Cycle 1", "C¶Group 2'Cycle 2"}
+        For i As Integer = 0 To Tags.Length - 1
+            lines.Add("Tag¶Station 1'0,2¶" & If(i < 9, "Group 1¶Cycle 1¶", "Group 2¶Cycle 2¶") & Tags(i) & "¶0¶")
+        Next
+        Return ProjectFile(lines.ToArray())
+    End Function
+
+    Friend Shared Sub FillMemory(ByVal plc As Plc)
+        plc.Send("set D 100 FFFE FFFE 1234 2000 5678 1234 FFFF FFFF 5678 1234 0000 3FC0 2C95 02B3")
+        plc.Send("set R 10 0001")
+        plc.Send("set H 5 002A")
+    End Sub
+
+    Friend Shared Function Connected(ByVal c As HostLink_, ByVal values As Dictionary(Of UInteger, String)) As Boolean
+        AddHandler c.ReadValue_, Sub(sender, id, value) values(id) = value
+        c.Connect_ = True
+        Return WaitFor(Function() values.Count = Tags.Length)
+    End Function
+
+    Private Shared Sub ReadsAndWrites(ByVal network As String, ByVal plc As Plc)
+        FillMemory(plc)
+        Using c As New HostLink_()
+            c.LoadSettings_ = Project(network)
+            Dim values As New Dictionary(Of UInteger, String)
+            Dim states As New List(Of Boolean)
+            AddHandler c.Connected_, Sub(sender, status) states.Add(status)
+            Assert.True(Connected(c, values))
+            Assert.Equal({"65534", "-2", "1234", DateText, "305419896", "-1", "12345678", "1.5", "12:34:56.789", "True", "False", "42"},
+                         Enumerable.Range(0, Tags.Length).Select(Function(i) values(CUInt(i))))
+            Assert.True(c.Connection_)
+            Assert.Equal({True}, states)
+
+            ' a change in the PLC's memory is read on the next poll
+            plc.Send("set H 5 0007")
+            Assert.True(WaitFor(Function() values(11) = "7"))
+
+            ' writes of each width reach the PLC's memory and are read back
+            c.Value_(1) = "-300"
+            c.Value_(4) = "4000000000"
+            c.Value_(7) = "-2.25"
+            c.Value_(10) = "1"
+            Assert.True(WaitFor(Function() values(1) = "-300" AndAlso values(4) = "4000000000" AndAlso values(7) = "-2.25" AndAlso values(10) = "True"))
+            Assert.Equal("FED4", plc.Send("get D 101"))
+            Assert.Equal("2800", plc.Send("get D 104"))
+            Assert.Equal("EE6B", plc.Send("get D 105"))
+            Assert.Equal("0021", plc.Send("get R 10"))
+
+            c.Connect_ = False
+            Assert.Equal({True, False}, states)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HostLinkSerialReadsAndWritesEveryType()
+        Using plc As New Plc("serial")
+            ReadsAndWrites("Host Link'" & plc.Info(1) & ",9600,Even,2,7,None,100,500", plc)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FinsReadsAndWritesEveryType()
+        Using plc As New Plc("fins")
+            ReadsAndWrites("Fins '" & plc.Info(1) & "," & plc.Info(3) & ",0,0,0,0,100,500,1", plc)
+        End Using
+    End Sub
+
+End Class
