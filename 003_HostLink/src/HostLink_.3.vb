@@ -73,7 +73,6 @@ Partial Public Class HostLink_
         ' PollSyc_ grows by 10 per tick and is compared with PollTime. The clamp keeps it bounded
         ' while polling is held off.
         If PollSyc_ > 10100 Then PollSyc_ = 10100 'Timer overflow prevualent
-        If SerialPort1.BytesToRead > 0 Then TimeOutSyc = False 'bytes waiting, as SerialPort1_DataReceived would (Mono never raises it)
         If TimeOutCnt <> -1 Then
             QueryCnt = QueryCnt + 1
             ' After 60000 ticks with TimeOutCnt not -1, the link is closed.
@@ -87,6 +86,7 @@ Partial Public Class HostLink_
         If QueryWait > 0 Then GoTo YazIslem 'Wait time done go to read process
         ' Reading process
         RcvStr = RcvStr & SerialPort1.ReadExisting() 'Gelen veri alınıyor
+        If RcvStr.Length > BytCntOnc_ Then TimeOutSyc = False 'new bytes, as SerialPort1_DataReceived would (Mono never raises it)
         ' If no new byte arrived since the previous tick and more than 4 characters are buffered,
         ' the reply is treated as stalled and counted as a read error.
         If BytCntOnc_ = RcvStr.Length And RcvStr.Length > 4 Then 'Bağlantı kopmuşsa
@@ -143,6 +143,7 @@ Partial Public Class HostLink_
 YazIslem: 'yazılacak işlemlerin kontrolü yapılıyor
         If QueryWait = 2 Then 'Yazma işleminde okuma işlemediğini hatırlatır
             RcvStr = RcvStr & SerialPort1.ReadExisting() 'Gelen veri alınıyor
+            If RcvStr.Length > BytCntOnc_ Then TimeOutSyc = False 'new bytes, as SerialPort1_DataReceived would (Mono never raises it)
             If BytCntOnc_ = RcvStr.Length And RcvStr.Length > 4 Then
                 SendHata()
             End If

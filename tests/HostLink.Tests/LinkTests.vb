@@ -20,6 +20,11 @@ Public Class LinkTests
         Return ProjectFile(lines.ToArray())
     End Function
 
+    ' A pty keeps 8 data bits and no parity; Mono opens it again only with those settings.
+    Friend Shared Function SerialNetwork(ByVal plc As Plc) As String
+        Return "Host Link'" & plc.Info(1) & ",9600,None,2,8,None,100,500"
+    End Function
+
     Friend Shared Sub FillMemory(ByVal plc As Plc)
         plc.Send("set D 100 FFFE FFFE 1234 2000 5678 1234 FFFF FFFF 5678 1234 0000 3FC0 2C95 02B3")
         plc.Send("set R 10 0001")
@@ -39,6 +44,8 @@ Public Class LinkTests
             Dim values As New Dictionary(Of UInteger, String)
             Dim states As New List(Of Boolean)
             AddHandler c.Connected_, Sub(sender, status) states.Add(status)
+            Dim timeouts As Integer
+            AddHandler c.TimeOut_, Sub(sender, station) timeouts += 1
             Assert.True(Connected(c, values))
             Assert.Equal({"65534", "-2", "1234", DateText, "305419896", "-1", "12345678", "1.5", "12:34:56.789", "True", "False", "42"},
                          Enumerable.Range(0, Tags.Length).Select(Function(i) values(CUInt(i))))
@@ -60,6 +67,10 @@ Public Class LinkTests
             Assert.Equal("EE6B", plc.Send("get D 105"))
             Assert.Equal("0021", plc.Send("get R 10"))
 
+            ' while the PLC answers, no timeout is reported
+            WaitFor(Function() False, 1.2)
+            Assert.Equal(0, timeouts)
+
             c.Connect_ = False
             Assert.Equal({True, False}, states)
         End Using
@@ -68,7 +79,44 @@ Public Class LinkTests
     <Fact>
     Public Sub HostLinkSerialReadsAndWritesEveryType()
         Using plc As New Plc("serial")
-            ReadsAndWrites("Host Link'" & plc.Info(1) & ",9600,Even,2,7,None,100,500", plc)
+            ReadsAndWrites(SerialNetwork(plc), plc)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LinkErrorsAreReportedRetriedAndReconnected()
+        Dim plc As New Plc("serial")
+        FillMemory(plc)
+        Using c As New HostLink_()
+            c.LoadSettings_ = Project(SerialNetwork(plc))
+            Dim values As New Dictionary(Of UInteger, String)
+            Assert.True(Connected(c, values))
+
+            ' a reply with a wrong FCS raises ReadErr_, and the query is sent again
+            Dim readErrors As New List(Of UInteger)
+            AddHandler c.ReadErr_, Sub(sender, id) readErrors.Add(id)
+            plc.Send("corrupt")
+            Assert.True(WaitFor(Function() readErrors.Count > 0))
+            plc.Send("set H 5 0009")
+            Assert.True(WaitFor(Function() values(11) = "9"))
+
+            ' after a drop, AutoStart_ connects again
+            Dim states As New List(Of Boolean)
+            AddHandler c.Connected_, Sub(sender, status) states.Add(status)
+            c.AutoStart_ = True
+            c.Connect_ = False
+            Assert.True(WaitFor(Function() states.Count = 2))
+            Assert.Equal({False, True}, states)
+            c.AutoStart_ = False
+
+            ' a PLC that no longer answers: TimeOut_ names the station, the station is marked
+            Dim timeouts As New List(Of String)
+            AddHandler c.TimeOut_, Sub(sender, station) timeouts.Add(station)
+            plc.Dispose()
+            Assert.True(WaitFor(Function() timeouts.Count >= 3))
+            Assert.Equal("Station 1", timeouts(0))
+            Assert.Equal("Station 1", c.PlcErrorList_()(0))
+            c.Connect_ = False
         End Using
     End Sub
 
