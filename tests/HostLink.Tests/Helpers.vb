@@ -1,4 +1,5 @@
 Imports System.Diagnostics
+Imports System.Reflection
 Imports System.Threading
 
 Public Module Helpers
@@ -16,12 +17,67 @@ Public Module Helpers
         Return True
     End Function
 
+    ''' <summary>Calls a member of the control that is not public, as its own events would.</summary>
+    Public Function CallPrivate(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(target, args)
+    End Function
+
+    Public Function FieldOf(ByVal target As Object, ByVal name As String) As Object
+        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
+    End Function
+
+    ''' <summary>A HostLink_ docked in a shown form, as a host program places it.</summary>
+    Public Function Hosted() As HostLink_
+        Dim host As New Form With {.Size = New Drawing.Size(700, 450)}
+        Dim c As New HostLink_ With {.Dock = DockStyle.Fill}
+        host.Controls.Add(c)
+        host.Show()
+        Return c
+    End Function
+
+    ''' <summary>A mouse click on a tree node, through the tree's MouseUp handler.</summary>
+    Public Sub ClickNode(ByVal c As HostLink_, ByVal node As TreeNode, Optional ByVal button As MouseButtons = MouseButtons.Left)
+        node.EnsureVisible()
+        Dim bounds As Drawing.Rectangle = node.Bounds
+        CallPrivate(c, "TreeView1_MouseUp", c.TreeView1, New MouseEventArgs(button, 1, bounds.X + 2, bounds.Y + bounds.Height \ 2, 0))
+    End Sub
+
     ''' <summary>Writes a .hst project file of the given lines and returns its path.</summary>
     Public Function ProjectFile(ByVal ParamArray lines() As String) As String
         Dim file As String = Path.GetTempFileName()
         IO.File.WriteAllLines(file, lines)
         Return file
     End Function
+
+    ''' <summary>
+    ''' Answers the next modal dialog of type T that opens: fills it, then closes it with result.
+    ''' </summary>
+    Public Sub Answer(Of T As Form)(ByVal fill As Action(Of T), Optional ByVal result As DialogResult = DialogResult.OK)
+        Dim poll As New System.Windows.Forms.Timer With {.Interval = 20}
+        AddHandler poll.Tick, Sub()
+                                  Dim dialog As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f.Modal)
+                                  If dialog Is Nothing Then Exit Sub
+                                  poll.Stop()
+                                  fill(dialog)
+                                  If result <> DialogResult.None Then dialog.DialogResult = result
+                              End Sub
+        poll.Start()
+    End Sub
+
+    ''' <summary>Answers the next file dialog with the file name it was given, by its Open or Save button.</summary>
+    Public Sub AnswerFile()
+        Answer(Of Form)(Sub(dialog) Press(dialog), DialogResult.None)
+    End Sub
+
+    Private Sub Press(ByVal parent As Control)
+        For Each child As Control In parent.Controls
+            If TypeOf child Is Button AndAlso (child.Text = "Open" OrElse child.Text = "Save") Then
+                CType(child, Button).PerformClick()
+                Exit Sub
+            End If
+            Press(child)
+        Next
+    End Sub
 
 End Module
 
