@@ -56,6 +56,17 @@ Public Class LinkTests
             plc.Send("set H 5 0007")
             Assert.True(WaitFor(Function() values(11) = "7"))
 
+            ' a group switched off by name is not read, the other group still is
+            c.GroupEnable_("Group 2") = False
+            Assert.False(c.GroupEnable_("Group 2"))
+            plc.Send("set H 5 0003")
+            plc.Send("set D 100 0001")
+            Assert.True(WaitFor(Function() values(0) = "1"))
+            WaitFor(Function() False, 0.5)
+            Assert.Equal("7", values(11))
+            c.GroupEnable_("Group 2") = True
+            Assert.True(WaitFor(Function() values(11) = "3"))
+
             ' writes of each width reach the PLC's memory and are read back
             c.Value_(1) = "-300"
             c.Value_(4) = "4000000000"
