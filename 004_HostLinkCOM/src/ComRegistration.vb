@@ -18,7 +18,8 @@ Friend Module ComRegistration
                 miscStatus.SetValue("", "131457")
             End Using
             Using typeLib As RegistryKey = classKey.CreateSubKey("TypeLib")
-                typeLib.SetValue("", Runtime.InteropServices.Marshal.GetTypeLibGuidForAssembly(t.Assembly).ToString("B").ToUpper())
+                Dim library As Runtime.InteropServices.GuidAttribute = CType(t.Assembly.GetCustomAttributes(GetType(Runtime.InteropServices.GuidAttribute), False)(0), Runtime.InteropServices.GuidAttribute)
+                typeLib.SetValue("", "{" & library.Value.ToUpper() & "}")
             End Using
             Using version As RegistryKey = classKey.CreateSubKey("Version")
                 Dim v As Version = t.Assembly.GetName().Version

@@ -27,7 +27,8 @@ Module Program
         If args(0) = "serial" Then
             link = New Thread(Sub() Serial(args(1)))
         Else
-            link = New Thread(Sub() Fins(CInt(args(1))))
+            Dim udp As New UdpClient(CInt(args(1)))
+            link = New Thread(Sub() Fins(udp))
         End If
         link.IsBackground = True
         link.Start()
@@ -122,14 +123,12 @@ Module Program
         Return x.ToString("X2")
     End Function
 
-    Private Sub Fins(ByVal udpPort As Integer)
-        Using udp As New UdpClient(udpPort)
-            Do
-                Dim remote As IPEndPoint = Nothing
-                Dim reply() As Byte = FinsReply(udp.Receive(remote))
-                If reply IsNot Nothing Then udp.Send(reply, reply.Length, remote)
-            Loop
-        End Using
+    Private Sub Fins(ByVal udp As UdpClient)
+        Do
+            Dim remote As IPEndPoint = Nothing
+            Dim reply() As Byte = FinsReply(udp.Receive(remote))
+            If reply IsNot Nothing Then udp.Send(reply, reply.Length, remote)
+        Loop
     End Sub
 
     ' FINS command: a 10-byte header (ICF, RSV, GCT, destination net/node/unit, source

@@ -2,6 +2,7 @@
 ''' Editing a project through the control's own tool strip, tree menu and grid, as a user does.
 ''' </summary>
 Public Class EditingTests
+    Inherits UiTest
 
     Private Shared Function Messages(ByVal c As HostLink_) As List(Of String)
         Dim list As New List(Of String)

@@ -111,3 +111,15 @@ Public NotInheritable Class Plc
     End Sub
 
 End Class
+
+''' <summary>Closes the windows a test opened, so that none is left to Mono's finalizers.</summary>
+Public MustInherit Class UiTest
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each window As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            window.Dispose()
+        Next
+    End Sub
+
+End Class

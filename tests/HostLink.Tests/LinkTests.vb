@@ -3,6 +3,7 @@
 ''' types, read and written over Host Link (serial) and FINS (UDP).
 ''' </summary>
 Public Class LinkTests
+    Inherits UiTest
 
     Private Shared ReadOnly Tags As String() = {
         "DM 100¶Tag_1¶Usigned int16", "DM 101¶Tag_2¶Signed int16", "DM 102¶Tag_3¶Bcd", "DM 103¶Tag_4¶Date",

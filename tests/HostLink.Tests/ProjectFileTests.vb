@@ -1,4 +1,5 @@
 Public Class ProjectFileTests
+    Inherits UiTest
 
     Private Shared ReadOnly Lines As String() = {
         "D¶1¶1¶1¶1¶1¶1¶",

@@ -1,5 +1,6 @@
 ''' <summary>Settings by name, lists and state, and display toggles of the control's public API.</summary>
 Public Class SettingsTests
+    Inherits UiTest
 
     Private Shared Function Loaded() As HostLink_
         Dim c As HostLink_ = Hosted()
