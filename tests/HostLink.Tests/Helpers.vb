@@ -26,6 +26,10 @@ Public Module Helpers
         Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
     End Function
 
+    Public Sub SetField(ByVal target As Object, ByVal name As String, ByVal value As Object)
+        target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(target, value)
+    End Sub
+
     ''' <summary>A HostLink_ docked in a shown form, as a host program places it.</summary>
     Public Function Hosted() As HostLink_
         Dim host As New Form With {.Size = New Drawing.Size(700, 450)}
