@@ -79,6 +79,16 @@ Public Class LinkTests
             Assert.Equal("EE6B", plc.Send("get D 105"))
             Assert.Equal("0021", plc.Send("get R 10"))
 
+            ' the control's own Write Value column queues a checked value the same way
+            c.DataGridView1.CurrentCell = c.DataGridView1.Rows(11).Cells(4)
+            c.DataGridView1.Rows(11).Cells(4).Value = "99"
+            CallPrivate(c, "DataGridView1_CellEndEdit", c.DataGridView1, New DataGridViewCellEventArgs(4, 11))
+            Assert.True(WaitFor(Function() values(11) = "99"))
+            Assert.Equal("0063", plc.Send("get H 5"))
+            c.DataGridView1.Rows(11).Cells(4).Value = "x"
+            CallPrivate(c, "DataGridView1_CellEndEdit", c.DataGridView1, New DataGridViewCellEventArgs(4, 11))
+            Assert.Equal("Wrong Value!", c.DataGridView1.Rows(11).Cells(4).ErrorText)
+
             ' while the PLC answers, no timeout is reported
             WaitFor(Function() False, 1.2)
             Assert.Equal(0, timeouts)
