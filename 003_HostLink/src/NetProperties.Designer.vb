@@ -76,16 +76,16 @@ Partial Class NetProperties
         '
         'RadioButton5
         '
-        Me.RadioButton5.AutoSize = True
         Me.RadioButton5.Location = New System.Drawing.Point(10, 18)
+        Me.RadioButton5.Size = New System.Drawing.Size(80, 20)
         Me.RadioButton5.Text = "Host Link"
         Me.RadioButton5.Name = "RadioButton5"
         Me.RadioButton5.TabIndex = 1
         '
         'RadioButton6
         '
-        Me.RadioButton6.AutoSize = True
         Me.RadioButton6.Location = New System.Drawing.Point(120, 18)
+        Me.RadioButton6.Size = New System.Drawing.Size(80, 20)
         Me.RadioButton6.Text = "Fins"
         Me.RadioButton6.Name = "RadioButton6"
         Me.RadioButton6.TabIndex = 2
@@ -168,16 +168,16 @@ Partial Class NetProperties
         '
         'RadioButton1
         '
-        Me.RadioButton1.AutoSize = True
         Me.RadioButton1.Location = New System.Drawing.Point(10, 15)
+        Me.RadioButton1.Size = New System.Drawing.Size(80, 20)
         Me.RadioButton1.Text = "1"
         Me.RadioButton1.Name = "RadioButton1"
         Me.RadioButton1.TabIndex = 12
         '
         'RadioButton2
         '
-        Me.RadioButton2.AutoSize = True
         Me.RadioButton2.Location = New System.Drawing.Point(90, 15)
+        Me.RadioButton2.Size = New System.Drawing.Size(80, 20)
         Me.RadioButton2.Text = "2"
         Me.RadioButton2.Name = "RadioButton2"
         Me.RadioButton2.TabIndex = 13
@@ -194,16 +194,16 @@ Partial Class NetProperties
         '
         'RadioButton3
         '
-        Me.RadioButton3.AutoSize = True
         Me.RadioButton3.Location = New System.Drawing.Point(10, 15)
+        Me.RadioButton3.Size = New System.Drawing.Size(80, 20)
         Me.RadioButton3.Text = "7"
         Me.RadioButton3.Name = "RadioButton3"
         Me.RadioButton3.TabIndex = 15
         '
         'RadioButton4
         '
-        Me.RadioButton4.AutoSize = True
         Me.RadioButton4.Location = New System.Drawing.Point(90, 15)
+        Me.RadioButton4.Size = New System.Drawing.Size(80, 20)
         Me.RadioButton4.Text = "8"
         Me.RadioButton4.Name = "RadioButton4"
         Me.RadioButton4.TabIndex = 16
