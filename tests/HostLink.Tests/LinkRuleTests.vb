@@ -137,4 +137,17 @@ Public Class LinkRuleTests
         Assert.Equal("7", c.DataGridView2.Rows(0).Cells(7).Value)
     End Sub
 
+    <Fact>
+    Public Sub UnlicensedRunsEndAtTheTimeLimit()
+        Dim c As HostLink_ = Loaded(LinkTests.Project("Host Link'/dev/ttyS9,9600,Even,2,7,None,100,500"))
+        c.Licence_("Someone") = "000-000"
+        Dim states As New List(Of Boolean)
+        AddHandler c.Connected_, Sub(sender, status) states.Add(status)
+        SetField(c, "QueryCnt", 59999)
+        CallPrivate(c, "Poke_Tick", c.Poke, EventArgs.Empty)
+        Assert.Empty(states)
+        CallPrivate(c, "Poke_Tick", c.Poke, EventArgs.Empty)
+        Assert.Equal({False}, states)
+    End Sub
+
 End Class
