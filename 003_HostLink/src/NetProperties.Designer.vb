@@ -235,7 +235,6 @@ Partial Class NetProperties
         '
         Me.NumericUpDown3.Location = New System.Drawing.Point(308, 94)
         Me.NumericUpDown3.Size = New System.Drawing.Size(100, 20)
-        Me.NumericUpDown3.Minimum = New Decimal(New Integer() {0, 0, 0, 0})
         Me.NumericUpDown3.Maximum = New Decimal(New Integer() {65535, 0, 0, 0})
         Me.NumericUpDown3.Value = New Decimal(New Integer() {9600, 0, 0, 0})
         Me.NumericUpDown3.Name = "NumericUpDown3"
@@ -253,7 +252,6 @@ Partial Class NetProperties
         '
         Me.NumericUpDown4.Location = New System.Drawing.Point(308, 121)
         Me.NumericUpDown4.Size = New System.Drawing.Size(100, 20)
-        Me.NumericUpDown4.Minimum = New Decimal(New Integer() {0, 0, 0, 0})
         Me.NumericUpDown4.Maximum = New Decimal(New Integer() {255, 0, 0, 0})
         Me.NumericUpDown4.Name = "NumericUpDown4"
         Me.NumericUpDown4.TabIndex = 22
@@ -270,7 +268,6 @@ Partial Class NetProperties
         '
         Me.NumericUpDown5.Location = New System.Drawing.Point(308, 148)
         Me.NumericUpDown5.Size = New System.Drawing.Size(100, 20)
-        Me.NumericUpDown5.Minimum = New Decimal(New Integer() {0, 0, 0, 0})
         Me.NumericUpDown5.Maximum = New Decimal(New Integer() {255, 0, 0, 0})
         Me.NumericUpDown5.Name = "NumericUpDown5"
         Me.NumericUpDown5.TabIndex = 24
@@ -287,7 +284,6 @@ Partial Class NetProperties
         '
         Me.NumericUpDown6.Location = New System.Drawing.Point(308, 175)
         Me.NumericUpDown6.Size = New System.Drawing.Size(100, 20)
-        Me.NumericUpDown6.Minimum = New Decimal(New Integer() {0, 0, 0, 0})
         Me.NumericUpDown6.Maximum = New Decimal(New Integer() {255, 0, 0, 0})
         Me.NumericUpDown6.Name = "NumericUpDown6"
         Me.NumericUpDown6.TabIndex = 26
@@ -304,7 +300,6 @@ Partial Class NetProperties
         '
         Me.NumericUpDown8.Location = New System.Drawing.Point(308, 202)
         Me.NumericUpDown8.Size = New System.Drawing.Size(100, 20)
-        Me.NumericUpDown8.Minimum = New Decimal(New Integer() {0, 0, 0, 0})
         Me.NumericUpDown8.Maximum = New Decimal(New Integer() {255, 0, 0, 0})
         Me.NumericUpDown8.Name = "NumericUpDown8"
         Me.NumericUpDown8.TabIndex = 28
@@ -321,7 +316,6 @@ Partial Class NetProperties
         '
         Me.NumericUpDown7.Location = New System.Drawing.Point(308, 229)
         Me.NumericUpDown7.Size = New System.Drawing.Size(100, 20)
-        Me.NumericUpDown7.Minimum = New Decimal(New Integer() {0, 0, 0, 0})
         Me.NumericUpDown7.Maximum = New Decimal(New Integer() {255, 0, 0, 0})
         Me.NumericUpDown7.Name = "NumericUpDown7"
         Me.NumericUpDown7.TabIndex = 30

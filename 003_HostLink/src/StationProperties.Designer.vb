@@ -56,7 +56,6 @@ Partial Class StationProperties
         '
         Me.NumericUpDown5.Location = New System.Drawing.Point(120, 38)
         Me.NumericUpDown5.Size = New System.Drawing.Size(100, 20)
-        Me.NumericUpDown5.Minimum = New Decimal(New Integer() {0, 0, 0, 0})
         Me.NumericUpDown5.Maximum = New Decimal(New Integer() {255, 0, 0, 0})
         Me.NumericUpDown5.Name = "NumericUpDown5"
         Me.NumericUpDown5.TabIndex = 3
@@ -73,7 +72,6 @@ Partial Class StationProperties
         '
         Me.NumericUpDown6.Location = New System.Drawing.Point(120, 64)
         Me.NumericUpDown6.Size = New System.Drawing.Size(100, 20)
-        Me.NumericUpDown6.Minimum = New Decimal(New Integer() {0, 0, 0, 0})
         Me.NumericUpDown6.Maximum = New Decimal(New Integer() {10, 0, 0, 0})
         Me.NumericUpDown6.Name = "NumericUpDown6"
         Me.NumericUpDown6.TabIndex = 5
