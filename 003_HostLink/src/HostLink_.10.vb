@@ -495,10 +495,12 @@ Partial Public Class HostLink_
         End Get
         Set(ByVal value As UInt16)
             ' Unlike the port settings, the poll time may change while connected. It is still
-            ' ignored when the tree is empty.
+            ' ignored when the tree is empty. Only comma field 6, on Host Link and on FINS, changes.
             If TreeView1.Nodes.Count > 0 Then
                 PollTime = value ' Poll Timer
-                TreeView1.Nodes(0).Text = "Host Link'" & PcPort & "," & PcBaudrate & "," & PcParity & "," & PcStopBit & "," & PcDataBit & "," & PcFlowCon & "," & PollTime & "," & TimeOutTime
+                Dim net_delim_() As String = Split(TreeView1.Nodes(0).Text, ",")
+                net_delim_(6) = PollTime
+                TreeView1.Nodes(0).Text = Join(net_delim_, ",")
             End If
         End Set
     End Property

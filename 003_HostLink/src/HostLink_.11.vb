@@ -56,18 +56,11 @@ Partial Public Class HostLink_
         Set(ByVal value As UShort)
             If TreeView1.Nodes.Count > 0 Then
                 TimeOutTime = value     ''Timeout Time 
-                ' Example root text: "Host Link'COM1,9600,None,1,8,None,100,500", with poll time
-                ' and timeout last. The Pc fields must already hold the port settings, since they
-                ' are written back here.
-                TreeView1.Nodes(0).Text = "Host Link" & "'" & _
-                PcPort & "," & _
-                PcBaudrate & "," & _
-                PcParity & "," & _
-                PcStopBit & "," & _
-                PcDataBit & "," & _
-                PcFlowCon & "," & _
-                PollTime & "," & _
-                TimeOutTime
+                ' Example root text: "Host Link'COM1,9600,None,1,8,None,100,500". On Host Link and
+                ' on FINS the timeout is comma field 7, and only that field changes.
+                Dim net_delim_() As String = Split(TreeView1.Nodes(0).Text, ",")
+                net_delim_(7) = TimeOutTime
+                TreeView1.Nodes(0).Text = Join(net_delim_, ",")
             End If
         End Set
     End Property
@@ -251,8 +244,8 @@ Partial Public Class HostLink_
 
         Dim I As Integer
         On Error Resume Next
-        ' While Connect is enabled this returns True at once, without looking at any row.
-        If Connect.Enabled = True Then
+        ' While connected this returns True at once, without looking at any row.
+        If Connect.Enabled = False Then
             Return True
         End If
 

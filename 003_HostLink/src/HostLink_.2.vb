@@ -63,8 +63,7 @@ Partial Public Class HostLink_
         If SelectNode = 2 Then GroupGotur(TreeView1.SelectedNode.Text)
         HataKontrol()
 
-        ' An empty tag table returns here without raising GenericErr_.
-        If DataGridView2.RowCount - 1 < 0 Then Exit Sub
+        If DataGridView2.RowCount - 1 < 0 Then GoTo L2
 
         For m = 0 To DataGridView2.RowCount - 1
             ' A cell left with error text in address, or type, columns stops the connect silently.

@@ -456,10 +456,9 @@ Hata:
                 If DataGridView2.Rows(RowNo_).Cells(8).Value <> "" Then Exit For
             Next
             GroupCyc()
+        Else
+            FailRepeat = FailRepeat + 1 'Hata tekrar kontrol değeri artırılıyor
         End If
-        ' This runs after the reset above too, so a row reached by skipping starts with FailRepeat
-        ' = 1.
-        FailRepeat = FailRepeat + 1 'Hata tekrar kontrol değeri artırılıyor
         PollSyc_ = 0
         RcvStr = "" 'Gelen veri temizleniyor
         BytCntOnc_ = 0

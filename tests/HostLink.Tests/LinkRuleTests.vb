@@ -97,6 +97,10 @@ Public Class LinkRuleTests
         Assert.Equal(9, CInt(FieldOf(c, "RowNo_")))
         Assert.True(CType(FieldOf(c, "RowsErr"), Boolean())(0))
         Assert.Equal("3", c.BadCount.Text)
+        ' the next block gets the station's full count of retries too
+        CallPrivate(c, "Hata", False)
+        CallPrivate(c, "Hata", False)
+        Assert.Equal(9, CInt(FieldOf(c, "RowNo_")))
 
         Dim answers As New List(Of String)
         AddHandler c.SetErr_, Sub(sender, id) answers.Add("SetErr " & id)
@@ -109,6 +113,17 @@ Public Class LinkRuleTests
         Next
         Assert.Equal({"SetErr 4", "SetErr 4", "SetErr 4", "ReadValue 4"}, answers)
         Assert.Equal({-1, -1}, CType(FieldOf(c, "YazRowNo"), Integer()))
+    End Sub
+
+    <Fact>
+    Public Sub ConnectWithNoTagsSaysTheTagListIsEmpty()
+        Dim c As New HostLink_()
+        c.LoadSettings_ = ProjectFile("A¶Host Link'/dev/ttyS9,9600,Even,2,7,None,100,500", "B¶Station 1'0,2", "C¶Group 1'Cycle 1")
+        Dim messages As New List(Of String)
+        AddHandler c.GenericErr_, Sub(sender, message) messages.Add(message)
+        c.Connect_ = True
+        Assert.Equal({"Tag list empty! First of all creating Tag."}, messages)
+        Assert.False(c.Connect_)
     End Sub
 
     <Fact>

@@ -42,6 +42,12 @@ Public Class SettingsTests
         c.GroupCycle_("Group 2") = 20000
         Assert.Equal("Group 2'Cycle 10000", c.TreeView1.Nodes(0).Nodes(1).Nodes(0).Text)
         Assert.Equal("Cycle 10000", c.TagList_()(2, 2))
+
+        ' on a FINS network the poll time and the timeout change only their own fields
+        c.TreeView1.Nodes(0).Text = "Fins '10.9.8.7,9600,0,5,0,0,100,500,3"
+        c.PollTime_ = 250
+        c.TimeOutTime_ = 900
+        Assert.Equal("Fins '10.9.8.7,9600,0,5,0,0,250,900,3", c.NetworkInfo_)
     End Sub
 
     <Fact>
@@ -50,6 +56,10 @@ Public Class SettingsTests
         Assert.Equal({"Station 1,Group 1,1", "Station 2,Group 2,4"}, CType(c.CreateGroupList(), String()))
         Assert.Equal({1US, 4US}, CType(c.CreateGroupListValue(), UShort()))
         Assert.True(c.TagListErr_())
+        Dim wrong As HostLink_ = Hosted()
+        wrong.LoadSettings_ = ProjectFile("A¶Host Link'/dev/ttyS9,9600,Even,2,7,None,100,500", "B¶Station 1'0,2", "C¶Group 1'Cycle 1",
+            "Tag¶Station 1'0,2¶Group 1¶Cycle 1¶XX 100¶Tag_1¶Usigned int16¶0¶")
+        Assert.False(wrong.TagListErr_())
         Assert.False(c.Connection_)
         Assert.False(c.Connect_)
 
