@@ -144,7 +144,10 @@ kontrol:
     Private Sub DeleteGroup_Click(ByVal sender As Object, ByVal e As EventArgs) Handles DeleteGroup.Click
         DataGridView1.Rows.Clear()
         GroupGotur(TreeView1.SelectedNode.Text)
+        Dim onceki_ As TreeNode = If(TreeView1.SelectedNode.PrevNode, TreeView1.SelectedNode.Parent)
         TreeView1.SelectedNode.Remove()
+        ' Mono selects no node after removing the tree's last node; the one before it is taken then.
+        If TreeView1.SelectedNode Is Nothing Then TreeView1.SelectedNode = onceki_
         ' This checks whichever node the tree selects after the removal; if that is a station, the
         ' grid turns read-only and lists that station.
         If TreeView1.SelectedNode.Level = 1 Then
@@ -160,6 +163,8 @@ kontrol:
 
     Private Sub CycleSec_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CycleSec.Click
         CycleSec.BackColor = System.Drawing.Color.LemonChiffon
+        ' Mono closes the menu on Enter in the box and raises Click instead of KeyDown.
+        If GroupMenu.Visible = False Then CycleSec_KeyDown(sender, New KeyEventArgs(Keys.Enter))
     End Sub
 
     Private Sub CycleSec_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles CycleSec.KeyDown
@@ -206,6 +211,8 @@ kontrol:
 
     Private Sub NameSec_Click(ByVal sender As Object, ByVal e As EventArgs) Handles NameSec.Click
         NameSec.BackColor = System.Drawing.Color.LemonChiffon
+        ' Mono closes the menu on Enter in the box and raises Click instead of KeyDown.
+        If GroupMenu.Visible = False Then NameSec_KeyDown(sender, New KeyEventArgs(Keys.Enter))
     End Sub
 
     Private Sub NameSec_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles NameSec.KeyDown

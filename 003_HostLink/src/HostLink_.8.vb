@@ -240,7 +240,8 @@ reset:
     End Sub
 
     Private Sub DataGridView1_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellEndEdit
-        HataKontrol()
+        ' Mono ends the edit of the new row before it appends the next new row.
+        If e.RowIndex = DataGridView1.NewRowIndex Then BeginInvoke(New MethodInvoker(AddressOf HataKontrol)) Else HataKontrol()
     End Sub
 
     Public Function TagNameBul()

@@ -143,11 +143,12 @@ Public Class EditingTests
         ClickNode(c, station.Nodes(0))
         c.DataGridView1.Rows.Add("DM 5")
         ClickNode(c, station.Nodes(0), MouseButtons.Right)
+        ' Enter in a box, as Mono gives it: the menu closes and the box's Click comes
         c.GroupMenu.Close()
         c.NameSec.Text = "Mixer"
-        CallPrivate(c, "NameSec_KeyDown", c.NameSec, New KeyEventArgs(Keys.Enter))
+        c.NameSec.PerformClick()
         c.CycleSec.Text = "5000"
-        CallPrivate(c, "CycleSec_KeyDown", c.CycleSec, New KeyEventArgs(Keys.Enter))
+        c.CycleSec.PerformClick()
         Assert.Equal("Mixer'Cycle 5000", station.Nodes(0).Text)
         c.CycleSec.Text = "500"
         CallPrivate(c, "CycleSec_Validated", c.CycleSec, EventArgs.Empty)
@@ -159,6 +160,26 @@ Public Class EditingTests
         c.DeleteGroup.PerformClick()
         Assert.Equal({"Group 2'Cycle 1"}, station.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
         Assert.Equal(0, CType(c.TagList_(), String(,)).GetLength(1))
+
+        ' the tree's last node: its station is selected and listed read-only
+        ClickNode(c, station.Nodes(0))
+        c.DeleteGroup.PerformClick()
+        Assert.Same(station, c.TreeView1.SelectedNode)
+        Assert.False(c.DataGridView1.AllowUserToAddRows)
+    End Sub
+
+    <Fact>
+    Public Sub ATagTypedIntoTheNewRowIsCheckedAtOnce()
+        Dim c As HostLink_ = Built()
+        ClickNode(c, c.TreeView1.Nodes(0).Nodes(0).Nodes(0))
+        Dim grid As DataGridView = c.DataGridView1
+        grid.CurrentCell = grid.Rows(grid.NewRowIndex).Cells(0)
+        grid.BeginEdit(False)
+        grid.EditingControl.Text = "DM 200"
+        grid.NotifyCurrentCellDirty(True)
+        grid.EndEdit()
+        Application.DoEvents()
+        Assert.Equal({"DM 200", "Tag_1", "Usigned int16"}, Enumerable.Range(0, 3).Select(Function(i) grid.Rows(0).Cells(i).Value))
     End Sub
 
     Private Shared Sub Typed(ByVal c As HostLink_, ByVal ParamArray cells() As String)
