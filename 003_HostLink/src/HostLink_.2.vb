@@ -194,6 +194,7 @@ Partial Public Class HostLink_
         RcvStr = ""
 
         If fins = False Then
+            SerialPort1.ReadTimeout = 0 'Mono's ReadExisting otherwise waits for a byte, and a silent PLC would never time out
             If SerialPort1.IsOpen = False Then SerialPort1.Open()
             BitSay_ = DataGridView2.Rows(0).Cells(8).Value
             ' Only the first block's command is written here, and Poke is enabled after it.

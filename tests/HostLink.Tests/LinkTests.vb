@@ -143,6 +143,27 @@ Public Class LinkTests
     End Sub
 
     <Fact>
+    Public Sub APlcSilentOnAnOpenLineTimesOut()
+        ' nothing answers on the PLC's end of the pair; socat closes the line after 3 s without traffic
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim line As Process = Process.Start("socat", "-T 3 pty,raw,echo=0,link=" & dir & "/plc pty,raw,echo=0,link=" & dir & "/port")
+        Assert.True(WaitFor(Function() File.Exists(dir & "/port")))
+        Using c As New HostLink_()
+            c.LoadSettings_ = Project("Host Link'" & dir & "/port,9600,None,2,8,None,100,500")
+            Dim timeouts As Integer
+            AddHandler c.TimeOut_, Sub(sender, station) timeouts += 1
+            c.Connect_ = True
+            Assert.True(WaitFor(Function() timeouts > 0))
+            Assert.False(line.HasExited)
+            c.Connect_ = False
+        End Using
+        line.Kill()
+        line.WaitForExit()
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
     Public Sub FinsReadsAndWritesEveryType()
         Using plc As New Plc("fins")
             ReadsAndWrites("Fins '" & plc.Info(1) & "," & plc.Info(3) & ",0,0,0,0,100,500,1", plc)
