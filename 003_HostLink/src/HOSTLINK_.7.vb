@@ -291,22 +291,22 @@ Partial Public Class HostLink_
         End If
 
         IntDay = CByte(TotalMiliSec / 86400000)
-        If (IntDay * 86400000) > TotalMiliSec Then
+        If (IntDay * 86400000L) > TotalMiliSec Then
             IntDay = IntDay - 1
         End If
 
         Inthour = CByte((TotalMiliSec - (IntDay * 86400000)) / 3600000)
-        If (Inthour * 3600000) + (IntDay * 86400000) > TotalMiliSec Then
+        If (Inthour * 3600000) + (IntDay * 86400000L) > TotalMiliSec Then
             Inthour = Inthour - 1
         End If
 
         IntMin = CByte((TotalMiliSec - (Inthour * 3600000) - (IntDay * 86400000)) / 60000)
-        If (IntMin * 60000) + (Inthour * 3600000) + (IntDay * 86400000) > TotalMiliSec Then
+        If (IntMin * 60000) + (Inthour * 3600000) + (IntDay * 86400000L) > TotalMiliSec Then
             IntMin = IntMin - 1
         End If
 
         IntSec = CByte((TotalMiliSec - (IntMin * 60000) - (Inthour * 3600000) - (IntDay * 86400000)) / 1000)
-        If (IntSec * 1000) + (IntMin * 60000) + (Inthour * 3600000) + (IntDay * 86400000) > TotalMiliSec Then
+        If (IntSec * 1000) + (IntMin * 60000) + (Inthour * 3600000) + (IntDay * 86400000L) > TotalMiliSec Then
             IntSec = IntSec - 1
         End If
 

@@ -213,13 +213,13 @@ Partial Public Class HostLink_
         ' Veri okuma yazma arayüzü
         Set(ByVal value As String)
             ' While disconnected, no write is made: ReadValue_ reports the current value, then
-            ' SetErr_ follows.
+            ' SetErr_ follows. A TagId beyond the last row raises only SetErr_.
             If Connect_ = False Then
-                RaiseEvent ReadValue_(Me, TagId, DataGridView2.Rows(TagId).Cells(6).Value)
+                If TagId <= DataGridView2.RowCount - 1 Then RaiseEvent ReadValue_(Me, TagId, DataGridView2.Rows(TagId).Cells(6).Value)
             Else
                 ' An empty value is a read request. It raises only ReadValue_, with the value from
                 ' column 6.
-                If value = "" Then          ' value boş ise okuma için kullanılır.
+                If value = "" And TagId <= DataGridView2.RowCount - 1 Then          ' value boş ise okuma için kullanılır.
                     RaiseEvent ReadValue_(Me, TagId, DataGridView2.Rows(TagId).Cells(6).Value)
                     Exit Property
                 End If

@@ -4,11 +4,13 @@ Partial Public Class HostLink_
     ''' <summary>
     ''' This keeps only the DataGridView2 rows whose cell 0 matches a child of the first root node
     ''' and whose cell 1 matches one of that child's sub-nodes. The kept rows come back in tree
-    ''' order, not in their earlier grid order.
+    ''' order, not in their earlier grid order. A row is kept once, under the first of two
+    ''' sub-nodes of one name.
     ''' </summary>
     Private Sub TagDiz()
         If TreeView1.Nodes.Count >= 1 Then
             Dim DeğerDiz(11, DataGridView2.RowCount - 1) As String
+            Dim Alındı(DataGridView2.RowCount - 1) As Boolean
             Dim ACK As Integer
             For i = 0 To TreeView1.Nodes(0).Nodes.Count - 1
                 For u = 0 To TreeView1.Nodes(0).Nodes(i).Nodes.Count - 1
@@ -17,7 +19,8 @@ Partial Public Class HostLink_
                             ' Only the text before the first apostrophe is compared. For example,
                             ' a node named "Dev1'x" matches cell 1 = "Dev1".
                             Dim Splt_name = Split(TreeView1.Nodes(0).Nodes(i).Nodes(u).Text, "'")
-                            If Splt_name(0) = DataGridView2.Rows(j).Cells(1).Value Then
+                            If Splt_name(0) = DataGridView2.Rows(j).Cells(1).Value And Not Alındı(j) Then
+                                Alındı(j) = True
                                 DeğerDiz(0, ACK) = DataGridView2.Rows(j).Cells(0).Value
                                 DeğerDiz(1, ACK) = DataGridView2.Rows(j).Cells(1).Value
                                 DeğerDiz(2, ACK) = DataGridView2.Rows(j).Cells(2).Value

@@ -133,7 +133,8 @@ Public Class LinkRuleTests
         AddHandler c.SetErr_, Sub(sender, id) answers.Add("SetErr " & id)
         AddHandler c.ReadValue_, Sub(sender, id, value) answers.Add("ReadValue " & id)
         c.Value_(0) = "5"
-        Assert.Equal({"ReadValue 0", "SetErr 0"}, answers)
+        c.Value_(99) = "5"
+        Assert.Equal({"ReadValue 0", "SetErr 0", "SetErr 99"}, answers)
 
         ' connected, as MpiConnect leaves the control
         c.DisConnect.Enabled = True
@@ -147,7 +148,8 @@ Public Class LinkRuleTests
         c.Value_(0) = "6"
         c.Value_(0) = "7"
         c.Value_(2) = "12"
-        Assert.Equal({"ReadValue 0", "SetErr 0"}, answers)
+        c.Value_(99) = ""
+        Assert.Equal({"ReadValue 0", "SetErr 0", "SetErr 99"}, answers)
         Assert.Equal({0, 0, 2, -1, -1}, CType(FieldOf(c, "YazRowNo"), Integer()))
         Assert.Equal("7", c.DataGridView2.Rows(0).Cells(7).Value)
     End Sub

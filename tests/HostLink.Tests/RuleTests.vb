@@ -58,6 +58,7 @@ Public Class RuleTests
         Assert.Equal({False, True}, {"1990-06-01", "1991-06-01"}.Select(Function(t) accepts("Date", t)))
         Assert.True(accepts("Time Of Day", "09:05:07"))
         Assert.Equal("9:5:7.0", FieldOf(c, "Ret_Sayi"))
+        Assert.Equal("24:20:31:23.647", c.Time(Integer.MaxValue))
     End Sub
 
     <Fact>
@@ -99,6 +100,14 @@ Public Class RuleTests
         Dim tags(,) As String = c.TagList_()
         Assert.Equal({"Group 1", "Group 1", "Group 2"}, {tags(1, 0), tags(1, 1), tags(1, 2)})
         Assert.Equal({"DM 1", "DM 2", "DM 5"}, {tags(3, 0), tags(3, 1), tags(3, 2)})
+
+        ' two groups of one name under a station: each of their rows is kept once
+        Dim twin As HostLink_ = Hosted()
+        twin.LoadSettings_ = ProjectFile("A¶Host Link'/dev/ttyS9,9600,Even,2,7,None,100,500", "B¶Station 1'0,2", "C¶Group 1'Cycle 1", "C¶Group 1'Cycle 2",
+                                         "Tag¶Station 1'0,2¶Group 1¶Cycle 1¶DM 1¶Tag_1¶Usigned int16¶0¶")
+        ClickNode(twin, twin.TreeView1.Nodes(0).Nodes(0).Nodes(0))
+        ClickNode(twin, twin.TreeView1.Nodes(0))
+        Assert.Equal(1, CType(twin.TagList_(), String(,)).GetLength(1))
     End Sub
 
 End Class
