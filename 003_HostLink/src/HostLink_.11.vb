@@ -39,10 +39,10 @@ Partial Public Class HostLink_
         End Get
         Set(ByVal Value As String)
             ' The setter does nothing when the tree has no root. The getter has no such guard and
-            ' fails on an empty tree.
+            ' fails on an empty tree. "300,800" sets the poll time to 300 and the timeout to 800.
             If TreeView1.Nodes.Count > 0 Then
-                PollTime = CUShort(Value)
-                TreeView1.Nodes(0).Text = Value
+                PollTime_ = CUShort(Split(Value, ",")(0))
+                TimeOutTime_ = CUShort(Split(Value, ",")(1))
             End If
         End Set
     End Property

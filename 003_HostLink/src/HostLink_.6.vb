@@ -185,8 +185,8 @@ kontrol:
     Private Sub CycleSec_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles CycleSec.Validated
         Dim ana_delim_() As String
         If integer_kontrol("Usigned int16", CycleSec.Text) = False Then Exit Sub
-        ' On leaving the box the accepted cycle range is 1 to 100.
-        If CycleSec.Text < 1 Or CycleSec.Text > 100 Then
+        ' On leaving the box the accepted cycle range is 1 to 10000, as on Enter.
+        If CycleSec.Text < 1 Or CycleSec.Text > 10000 Then
             CycleSec.BackColor = System.Drawing.Color.Salmon
             Exit Sub
         End If

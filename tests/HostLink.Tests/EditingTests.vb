@@ -150,11 +150,12 @@ Public Class EditingTests
         c.CycleSec.Text = "5000"
         c.CycleSec.PerformClick()
         Assert.Equal("Mixer'Cycle 5000", station.Nodes(0).Text)
+        ' leaving the box applies a cycle in the same range
         c.CycleSec.Text = "500"
         CallPrivate(c, "CycleSec_Validated", c.CycleSec, EventArgs.Empty)
-        Assert.Equal(Drawing.Color.Salmon, c.CycleSec.BackColor)
+        Assert.Equal("Mixer'Cycle 500", station.Nodes(0).Text)
         ClickNode(c, station)
-        Assert.Equal({"Station 1'0,2", "Mixer", "Cycle 5000"}, {c.TagList_()(0, 0), c.TagList_()(1, 0), c.TagList_()(2, 0)})
+        Assert.Equal({"Station 1'0,2", "Mixer", "Cycle 500"}, {c.TagList_()(0, 0), c.TagList_()(1, 0), c.TagList_()(2, 0)})
 
         ClickNode(c, station.Nodes(0))
         c.DeleteGroup.PerformClick()

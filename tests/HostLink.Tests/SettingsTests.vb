@@ -26,6 +26,9 @@ Public Class SettingsTests
         Assert.Equal("Host Link'/dev/ttyS3,19200,Odd,1,8,XOnXOff,200,900", c.NetworkInfo_)
         Assert.Equal({"/dev/ttyS3", "19200", "Odd", "1", "8", "XOnXOff", "200", "900"},
                      {c.ComPort_, CStr(c.PcBaudrate_), c.PcParity_, CStr(c.PcStopBit_), CStr(c.PcDataBit_), c.PcFlowCon_, CStr(c.PollTime_), CStr(c.TimeOutTime_)})
+        c.NetworkInfo_ = "300,800"
+        Assert.Equal("Host Link'/dev/ttyS3,19200,Odd,1,8,XOnXOff,300,800", c.NetworkInfo_)
+        Assert.Equal({300US, 800US}, {c.PollTime_, c.TimeOutTime_})
 
         c.StationAdress_("Station 1") = 300
         c.StationAdress_("Station 1") = 1
