@@ -281,11 +281,16 @@ Devam:
             End If
             GoodCountTcp = GoodCountTcp + 1
 
-            For Pos As Integer = 0 To TreeView1.Nodes(0).Nodes.Count - 1
-                If TreeView1.Nodes(0).Nodes(Pos).Text = DataGridView2.Rows(RowNo_).Cells(0).Value Then
-                    If TreeView1.Nodes(0).Nodes(Pos).BackColor = Drawing.Color.Salmon Then TreeView1.Nodes(0).Nodes(Pos).BackColor = Drawing.Color.White
-                End If
-            Next
+            ' This runs on a pool thread; the tree and the grid are read and changed on the
+            ' control's own thread.
+            Dim Isaretle As MethodInvoker = Sub()
+                                                For Pos As Integer = 0 To TreeView1.Nodes(0).Nodes.Count - 1
+                                                    If TreeView1.Nodes(0).Nodes(Pos).Text = DataGridView2.Rows(RowNo_).Cells(0).Value Then
+                                                        If TreeView1.Nodes(0).Nodes(Pos).BackColor = Drawing.Color.Salmon Then TreeView1.Nodes(0).Nodes(Pos).BackColor = Drawing.Color.White
+                                                    End If
+                                                Next
+                                            End Sub
+            If InvokeRequired Then Invoke(Isaretle) Else Isaretle()
             Exit Sub
         Catch ex As Exception
             Try
@@ -392,6 +397,7 @@ UdpHataVar:
         Return MsgByte                                      'Mesajı geri gönder
     End Function
     Private Sub TcpAlBitti(ByVal Result As IAsyncResult)
+        CType(CType(Result, Runtime.Remoting.Messaging.AsyncResult).AsyncDelegate, TcpRcv).EndInvoke(Result)
         TcpNext = True
     End Sub
     Private Sub PokeTcp_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PokeTcp.Tick

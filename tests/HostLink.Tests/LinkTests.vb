@@ -40,7 +40,7 @@ Public Class LinkTests
 
     Private Shared Sub ReadsAndWrites(ByVal network As String, ByVal plc As Plc)
         FillMemory(plc)
-        Using c As New HostLink_()
+        Using c As HostLink_ = Hosted()
             c.LoadSettings_ = Project(network)
             Dim values As New Dictionary(Of UInteger, String)
             Dim states As New List(Of Boolean)
@@ -89,9 +89,14 @@ Public Class LinkTests
             CallPrivate(c, "DataGridView1_CellEndEdit", c.DataGridView1, New DataGridViewCellEventArgs(4, 11))
             Assert.Equal("Wrong Value!", c.DataGridView1.Rows(11).Cells(4).ErrorText)
 
-            ' while the PLC answers, no timeout is reported
+            ' while the PLC answers, no timeout is reported, and a station marked by an earlier
+            ' failure is cleared on the control's own thread (as .NET checks under a debugger)
+            Control.CheckForIllegalCrossThreadCalls = True
+            c.TreeView1.Nodes(0).Nodes(0).BackColor = Drawing.Color.Salmon
             WaitFor(Function() False, 1.2)
+            Control.CheckForIllegalCrossThreadCalls = False
             Assert.Equal(0, timeouts)
+            Assert.Equal(Drawing.Color.White, c.TreeView1.Nodes(0).Nodes(0).BackColor)
 
             c.Connect_ = False
             Assert.Equal({True, False}, states)
