@@ -13,7 +13,7 @@ Partial Public Class HostLink_
             If My.Computer.FileSystem.FileExists(FileName_) Then
                 Dim islem As String
                 Dim Alanlar() As String
-                Dim DosyaG As System.IO.StreamReader = GetStreamReader()
+                Using DosyaG As System.IO.StreamReader = GetStreamReader()
 
                 ' Peek returns -1 at end of stream, so every line is read.
                 While DosyaG.Peek >= 0               ' dosyada okumadan geçirilmemiş başka bir değer varmı?
@@ -110,7 +110,7 @@ Partial Public Class HostLink_
                         End If
                     End If
                 End While                           '    okunabilecek değer kalmadığında 
-                DosyaG.Close()                      '    dosyayı kapat
+                End Using                           '    dosyayı kapat
             End If
 
         Catch ex As Exception

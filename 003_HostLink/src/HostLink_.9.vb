@@ -484,7 +484,9 @@ Partial Public Class HostLink_
 
             П.Close()
         Catch Ex As Exception
-            ' Save errors are reported through GenericErr_ instead of being thrown.
+            ' Save errors are reported through GenericErr_ instead of being thrown; the file is
+            ' closed first.
+            If П IsNot Nothing Then П.Close()
             RaiseEvent GenericErr_(Me, "File Save Error:" + Ex.Message)
         End Try
     End Sub
