@@ -235,6 +235,7 @@ Multiple:
     End Sub
 
     Private Sub Button27_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button27.Click
+        If ComboBox1.SelectedIndex = -1 Then Exit Sub
         If IsNumeric(TextBox8.Text) Then
             ' Only 1 to 100 is accepted.
             If TextBox8.Text > 0 And TextBox8.Text <= 100 Then

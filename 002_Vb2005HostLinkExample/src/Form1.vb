@@ -284,6 +284,8 @@ pass2:
 
     Private Sub Button27_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button27.Click
 
+        ' A group must be selected, because the cycle is stored per group name.
+        If ComboBox1.SelectedIndex = -1 Then Exit Sub
         If IsNumeric(TextBox8.Text) Then
             ' The accepted cycle is 1 to 100, and it is written to the group currently selected in
             ' ComboBox1.
