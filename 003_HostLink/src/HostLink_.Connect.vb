@@ -241,7 +241,7 @@ L1:
 
         Dim BitSayısı, IlkOkumaSatır, IlkOkuma As Integer
         Dim Arac, Arac2 As String
-        Dim Say, SonSatır As Integer
+        Dim Say, WordSayısı As Integer
 
 
         'bit sayısı bulunup kolon sayısı atılıyor.
@@ -371,7 +371,7 @@ L1:
                                     'Ilk okunan adres integer demektir.
                                     'E?er bir sonraki adres ilkadresin bir fazlası olmuyorsa yanlı?tır.
                                     If Split_1(0) + 1 <> Split2(0) Then
-                                        GoTo DoÄŸruDeÄŸil
+                                        GoTo DoğruDeğil
                                     Else
                                         'E?er eriyorsa string mi yoksa integer m? kontrol edilir.
                                         'E?er string ise integer oluncaya kadar Say de?eri tutulur.
@@ -383,7 +383,7 @@ L1:
                                     'E?er buraya girerse = datatype biti ayarlamas? unutulmu? demektir.
                                     'Ya da double word için bir fazlasına eri?iyordur.
                                     If Split_1(0) + 2 <> Split2(0) Then
-                                        GoTo DoÄŸruDeÄŸil
+                                        GoTo DoğruDeğil
                                     Else
                                         If Split2.Length > 1 Then
                                             Say = Say + 2
@@ -395,7 +395,7 @@ L1:
                                 If Split2.Length = 1 Then
                                     Say = Say + 2
                                     If Split_1(0) + 1 <> Split2(0) Then
-                                        GoTo DoÄŸruDeÄŸil
+                                        GoTo DoğruDeğil
                                     End If
 
                                 Else
@@ -404,26 +404,26 @@ L1:
                                     If Split_1(0) <> Split2(0) Then
                                         Say = Say + 2
                                         If Split_1(0) + 1 <> Split2(0) Then
-                                            GoTo DoÄŸruDeÄŸil
+                                            GoTo DoğruDeğil
                                         End If
                                     End If
                                 End If
                             End If
                             ' Device bitleri kar??la??tırılıyor
                             If Mid(DataGridView2.Rows(k).Cells(3).Value, 1, 1) <> Mid(DataGridView2.Rows(k + 1).Cells(3).Value, 1, 1) Then
-                                GoTo DoÄŸruDeÄŸil
+                                GoTo DoğruDeğil
 
                             Else
                                 ' Skips the block output and keeps adding rows to the current
                                 ' block.
-                                GoTo DoÄŸru
+                                GoTo Doğru
                             End If
                         End If
                     End If
                 End If
 
             End If
-DoÄŸruDeÄŸil:
+DoğruDeğil:
 
             Arac = IlkOkuma
             ' An address of more than four digits is left unpadded.
@@ -435,11 +435,11 @@ DoÄŸruDeÄŸil:
             ''Query içine @
             Arac = "@" & Query(0) & Query(1) & Query(2) & Query(3) & Arac
             ' Say is always even, since the widths are 0, 2 or 4 and the extras are 2. For
-            ' example, Signed int32 rows "D 100" and "D 102" give Say 8 and SonSatır 4. With unit
+            ' example, Signed int32 rows "D 100" and "D 102" give Say 8 and WordSayısı 4. With unit
             ' "00" this builds "@00RD01000004".
-            SonSatır = Say / 2
+            WordSayısı = Say / 2
 
-            Arac2 = SonSatır
+            Arac2 = WordSayısı
             If Arac2.Length < 4 Then
                 Do Until Arac2.Length = 4
                     Arac2 = "0" & Arac2
@@ -458,7 +458,7 @@ DoÄŸruDeÄŸil:
 
             ' From here column 9 of the block's first row holds the whole block length, not its
             ' own type width.
-            DataGridView2.Rows(IlkOkumaSatır).Cells(9).Value = SonSatır * 2
+            DataGridView2.Rows(IlkOkumaSatır).Cells(9).Value = WordSayısı * 2
 
             'IlkOkuma diye tutlan ve "if" le kontrol edilerek stringi olusturulan
             'adresin baslangıc adresi IlkOkuma ya yazılıyor
@@ -467,7 +467,7 @@ DoÄŸruDeÄŸil:
             IlkOkumaSatır = k + 1
             Say = 0
             If IlkOkumaSatır < DataGridView2.RowCount Then IlkOkuma = IlkSatır(IlkOkumaSatır)
-DoÄŸru:
+Doğru:
 
         Next
 

@@ -392,8 +392,8 @@ RE:
         GoTo RE
 Satıreklen:
         ' The station text is "name'address,NumericUpDown6", for example "Station 1'0,2".
-        Dim netstr As String = StationProperties.TextBox1.Text & "'" & StationProperties.NumericUpDown5.Value & "," & StationProperties.NumericUpDown6.Value
-        TreeView1.Nodes(0).Nodes.Add(netstr)
+        Dim StationStr As String = StationProperties.TextBox1.Text & "'" & StationProperties.NumericUpDown5.Value & "," & StationProperties.NumericUpDown6.Value
+        TreeView1.Nodes(0).Nodes.Add(StationStr)
 
         ' SelectedNode is the network node, because this item is enabled only at level 0.
         TreeView1.SelectedNode.Expand()
@@ -404,25 +404,25 @@ Satıreklen:
     ''' clash restarts the full scan.
     ''' </summary>
     Public Function StationNameBul()
-        Dim MachineName As String = "Station "
+        Dim first_name As String = "Station "
         Dim Ayir() As String
-        Dim Yenıisım As String
-        Dim SayisaT As Integer
+        Dim YeniIsim As String
+        Dim index_ As Integer
 Yeniat:
-        SayisaT += 1
-        Yenıisım = MachineName & SayisaT
+        index_ += 1
+        YeniIsim = first_name & index_
 
         For p As Integer = 0 To TreeView1.Nodes.Count - 1
             For j As Integer = 0 To TreeView1.Nodes(p).Nodes.Count - 1
                 Ayir = Split(TreeView1.Nodes(p).Nodes(j).Text, "'")
 
-                If Yenıisım = Ayir(0) Then
+                If YeniIsim = Ayir(0) Then
                     GoTo Yeniat
                 End If
             Next
         Next
 
-        Return MachineName & SayisaT
+        Return first_name & index_
     End Function
     ''' <summary>
     ''' This returns the lowest address from 0 that no station uses. With 0, 1 and 3 taken it

@@ -164,7 +164,7 @@ Partial Public Class HostLink_
 
             Dim RTU As String()                         'RTU Adres ve RTU Name ' i ayırmak için kullanılıyor.
             Dim StationInf() As String                  'Station Veriliyi tutar
-            Dim Query As String                         'PLC DataLinkBox Data Duzenlemesi
+            Dim RtuCopy As String                       'TreeView'da ki Istasyon String ini tutar
 
             If Connect.Enabled Then
                 ' Unlike the address, the retry count is clamped. A value of 12 is stored as 10,
@@ -177,18 +177,18 @@ Partial Public Class HostLink_
                         If RTU(0) = StationName Then
                             StationInf = Split(RTU(1), ",")
                             StationInf(1) = CStr(value)  'Failed Queries degisikligi
-                            Query = RTU(0) + "'" + StationInf(0) + "," + StationInf(1)
+                            RtuCopy = RTU(0) + "'" + StationInf(0) + "," + StationInf(1)
                             ' PLC Tree View Degisikliği
                             For k As Integer = 0 To DataGridView2.RowCount - 1    'Datagrid device degistirildi. Datagrid Degistir
                                 If TreeView1.Nodes(0).Nodes(i).Text = DataGridView2.Rows(k).Cells(0).Value Then   'Datagrid database degisikligi
                                     ' Cells(0) =RTU Name + Address degeri nindir
-                                    DataGridView2.Rows(k).Cells(0).Value = Query
+                                    DataGridView2.Rows(k).Cells(0).Value = RtuCopy
                                 End If
                             Next
 
                             ' This follows the same order as the address setter. Grid rows are
                             ' matched against the old node text, so the node must change last.
-                            TreeView1.Nodes(0).Nodes(i).Text = Query
+                            TreeView1.Nodes(0).Nodes(i).Text = RtuCopy
                             Exit For
                         End If
                     Next
@@ -294,7 +294,7 @@ Partial Public Class HostLink_
         End Get
 
         Set(ByVal value As UShort)
-            Dim Grubuns() As String
+            Dim GrupBilgi() As String
             Dim GroupViewDongu As Integer
             Dim GroupListeDongu As Integer
 
@@ -313,8 +313,8 @@ Partial Public Class HostLink_
                 ' station. The grid above is updated on every matching row.
                 For GroupViewDongu = 0 To TreeView1.Nodes(0).Nodes.Count - 1
                     For GroupListeDongu = 0 To TreeView1.Nodes(0).Nodes(GroupViewDongu).Nodes.Count - 1
-                        Grubuns = Split(TreeView1.Nodes(0).Nodes(GroupViewDongu).Nodes(GroupListeDongu).Text, "'")
-                        If GroupName = Grubuns(0) Then
+                        GrupBilgi = Split(TreeView1.Nodes(0).Nodes(GroupViewDongu).Nodes(GroupListeDongu).Text, "'")
+                        If GroupName = GrupBilgi(0) Then
                             TreeView1.Nodes(0).Nodes(GroupViewDongu).Nodes(GroupListeDongu).Text = GroupName & "'Cycle " & value
                             Exit Property
                         End If
@@ -365,10 +365,10 @@ Partial Public Class HostLink_
 
         For i As Integer = 0 To DataGridView2.RowCount - 1
             'Dizi() Datagridden elemanlari aktarir
-            Dim TagGroupGroupInf() As String = Split(CStr(DataGridView2.Rows(i).Cells(2).Value()), " ")
+            Dim CycleInf() As String = Split(CStr(DataGridView2.Rows(i).Cells(2).Value()), " ")
             Dim RTUBilgi() As String = Split(CStr(DataGridView2.Rows(i).Cells(0).Value()), "'")
 
-            Dim SonVeri As String = RTUBilgi(0) & "," & DataGridView2.Rows(i).Cells(1).Value() & "," & TagGroupGroupInf(1)
+            Dim SonVeri As String = RTUBilgi(0) & "," & DataGridView2.Rows(i).Cells(1).Value() & "," & CycleInf(1)
 
             ' A row is skipped only when it equals the previous entry, so duplicates collapse only
             ' when rows for the same station and group are adjacent. Example: two rows "PLC1'5,3"
@@ -394,9 +394,9 @@ Partial Public Class HostLink_
             ' The key here is the whole column-0 text plus column 1. One cycle value is kept for
             ' each run of equal adjacent keys.
             If SonDeger = SonVeri Then Continue For
-            Dim TagGroupGroupInf() As String = Split(CStr(DataGridView2.Rows(i).Cells(2).Value()), " ")
+            Dim CycleInf() As String = Split(CStr(DataGridView2.Rows(i).Cells(2).Value()), " ")
             ReDim Preserve dizi(dizi.Length)
-            dizi(dizi.Length - 1) = CUShort(TagGroupGroupInf(1))
+            dizi(dizi.Length - 1) = CUShort(CycleInf(1))
             SonDeger = SonVeri
         Next
         Return dizi

@@ -3,8 +3,8 @@ Partial Public Class HostLink_
 
     Friend Sub ReadValue()           'Okuma mesajı geldiğinde çalışır.
         Dim pinval As String
-        Dim MicroSecDec() As Byte = {0, 0, 0, 0}
-        Dim DateVal() As Byte = {0, 0, 0, 0}
+        Dim WordBytes() As Byte = {0, 0, 0, 0}
+        Dim DWordBytes() As Byte = {0, 0, 0, 0}
         Dim BitStr As String
         Dim ByteRead(512) As Byte
         Dim bit_word() As String
@@ -35,14 +35,14 @@ Partial Public Class HostLink_
         Do                                                                  'row leri döngü başı fins sırasıyla hostlink te.
             BitsInByte = False
 
-            MicroSecDec(3) = ByteRead(3 + ByteLastPos)        'byte array, datayı datagridview list deki row sırasına göre bölerek geri den ardına oku.             'Pic data type 0 in 1.  station 1 byte son
-            MicroSecDec(2) = ByteRead(3 + ByteLastPos + 1)    'Pic data type 1 in 2.  station 2 byte son
+            WordBytes(3) = ByteRead(3 + ByteLastPos)        'byte array, datayı datagridview list deki row sırasına göre bölerek geri den ardına oku.             'Pic data type 0 in 1.  station 1 byte son
+            WordBytes(2) = ByteRead(3 + ByteLastPos + 1)    'Pic data type 1 in 2.  station 2 byte son
             RowsErr(RowNo_) = False 'hata varsa sonra true olacak.
 
 
             If DataGridView2.Rows(RowNo_).Cells(5).Value = "Boolean" Then   'Pic datatype bool?
 
-                PinVal16 = BitConverter.ToUInt16(MicroSecDec, 2)            ' array de okunan 16 bit sayı
+                PinVal16 = BitConverter.ToUInt16(WordBytes, 2)            ' array de okunan 16 bit sayı
 
                 Dim index As Integer = -1
                 index = Array.IndexOf(bit_word_list, DataGridView2.Rows(RowNo_).Cells(3).Value)  'Bool word ise list de ara word mü diye
@@ -68,59 +68,59 @@ Partial Public Class HostLink_
 Diger1:
                 ByteLastPos = ByteLastPos + 2
             ElseIf DataGridView2.Rows(RowNo_).Cells(5).Value = "Bcd" Then   'datatype bcd 4 karakter
-                PinVal16_2 = BitConverter.ToUInt16(MicroSecDec, 2)         '4 karakterlik bir değer bir word
+                PinVal16_2 = BitConverter.ToUInt16(WordBytes, 2)         '4 karakterlik bir değer bir word
                 pinval = Hex(PinVal16_2)
                 ByteLastPos = ByteLastPos + 2
             ElseIf DataGridView2.Rows(RowNo_).Cells(5).Value = "Usigned int16" Then
-                pinval = BitConverter.ToUInt16(MicroSecDec, 2)
+                pinval = BitConverter.ToUInt16(WordBytes, 2)
                 ByteLastPos = ByteLastPos + 2
             ElseIf DataGridView2.Rows(RowNo_).Cells(5).Value = "Signed int16" Then
-                pinval = BitConverter.ToInt16(MicroSecDec, 2)
+                pinval = BitConverter.ToInt16(WordBytes, 2)
                 ByteLastPos = ByteLastPos + 2
             ElseIf DataGridView2.Rows(RowNo_).Cells(5).Value = "Date" Then   'script functions in Long Integers (4 bytes) yöntemi ile Date + Time, UK Date
                 BasDate = New DateTime(1990, 1, 1)      'seçilebilir basdate de olmalı
-                BasDate = BasDate.AddDays(BitConverter.ToUInt16(MicroSecDec, 2))
+                BasDate = BasDate.AddDays(BitConverter.ToUInt16(WordBytes, 2))
                 pinval = BasDate.ToShortDateString.ToString
                 ByteLastPos = ByteLastPos + 2
             Else
-                MicroSecDec(1) = ByteRead(3 + ByteLastPos + 2)   'array ye okunan datayı yaz 3.byte
-                MicroSecDec(0) = ByteRead(3 + ByteLastPos + 3)   'array ye okunan datayı yaz 4.byte
+                WordBytes(1) = ByteRead(3 + ByteLastPos + 2)   'array ye okunan datayı yaz 3.byte
+                WordBytes(0) = ByteRead(3 + ByteLastPos + 3)   'array ye okunan datayı yaz 4.byte
 
                 If DataGridView2.Rows(RowNo_).Cells(5).Value = "Usigned int32" Then
-                    DateVal(0) = MicroSecDec(2)
-                    DateVal(1) = MicroSecDec(3)
-                    DateVal(2) = MicroSecDec(0)
-                    DateVal(3) = MicroSecDec(1)
-                    pinval = BitConverter.ToUInt32(DateVal, 0)
+                    DWordBytes(0) = WordBytes(2)
+                    DWordBytes(1) = WordBytes(3)
+                    DWordBytes(2) = WordBytes(0)
+                    DWordBytes(3) = WordBytes(1)
+                    pinval = BitConverter.ToUInt32(DWordBytes, 0)
                     ByteLastPos = ByteLastPos + 4
                 ElseIf DataGridView2.Rows(RowNo_).Cells(5).Value = "Signed int32" Then
-                    DateVal(0) = MicroSecDec(2)
-                    DateVal(1) = MicroSecDec(3)
-                    DateVal(2) = MicroSecDec(0)
-                    DateVal(3) = MicroSecDec(1)
-                    pinval = BitConverter.ToInt32(DateVal, 0)
+                    DWordBytes(0) = WordBytes(2)
+                    DWordBytes(1) = WordBytes(3)
+                    DWordBytes(2) = WordBytes(0)
+                    DWordBytes(3) = WordBytes(1)
+                    pinval = BitConverter.ToInt32(DWordBytes, 0)
                     ByteLastPos = ByteLastPos + 4
                 ElseIf DataGridView2.Rows(RowNo_).Cells(5).Value = "Floatpoint" Then
-                    DateVal(0) = MicroSecDec(2)
-                    DateVal(1) = MicroSecDec(3)
-                    DateVal(2) = MicroSecDec(0)
-                    DateVal(3) = MicroSecDec(1)
-                    pinval = BitConverter.ToSingle(DateVal, 0)
+                    DWordBytes(0) = WordBytes(2)
+                    DWordBytes(1) = WordBytes(3)
+                    DWordBytes(2) = WordBytes(0)
+                    DWordBytes(3) = WordBytes(1)
+                    pinval = BitConverter.ToSingle(DWordBytes, 0)
                     ByteLastPos = ByteLastPos + 4
 
                 ElseIf DataGridView2.Rows(RowNo_).Cells(5).Value = "Time Of Day" Then
-                    DateVal(0) = MicroSecDec(2)
-                    DateVal(1) = MicroSecDec(3)
-                    DateVal(2) = MicroSecDec(0)
-                    DateVal(3) = MicroSecDec(1)
-                    pinval = TimeOfDay(BitConverter.ToUInt32(DateVal, 0))
+                    DWordBytes(0) = WordBytes(2)
+                    DWordBytes(1) = WordBytes(3)
+                    DWordBytes(2) = WordBytes(0)
+                    DWordBytes(3) = WordBytes(1)
+                    pinval = TimeOfDay(BitConverter.ToUInt32(DWordBytes, 0))
                     ByteLastPos = ByteLastPos + 4
                 ElseIf DataGridView2.Rows(RowNo_).Cells(5).Value = "Long Bcd" Then   'datatype bcd 4 karakter
-                    DateVal(0) = MicroSecDec(2)
-                    DateVal(1) = MicroSecDec(3)
-                    DateVal(2) = MicroSecDec(0)
-                    DateVal(3) = MicroSecDec(1)
-                    PinValu = BitConverter.ToUInt32(DateVal, 0)         '8 karakterlik bir değer bir word
+                    DWordBytes(0) = WordBytes(2)
+                    DWordBytes(1) = WordBytes(3)
+                    DWordBytes(2) = WordBytes(0)
+                    DWordBytes(3) = WordBytes(1)
+                    PinValu = BitConverter.ToUInt32(DWordBytes, 0)         '8 karakterlik bir değer bir word
                     pinval = Hex(PinValu)
                     ByteLastPos = ByteLastPos + 4
                 Else
@@ -247,7 +247,7 @@ Devam:
             Dim snData As Byte() = StringConverter()
             Dim ServerIp As String = IpAdr
             Dim PORT As String = UdpPort
-            If RedanduntIpSira = True Then
+            If RedundantIpSira = True Then
                 Dim Sıra As Integer
                 Sıra = Array.IndexOf(ServerIpArray, ServerIp2)
                 If Sıra > -1 Then
@@ -303,17 +303,17 @@ Devam:
         Exit Sub
 UdpHataVar:
         BadCountTcp = 1
-        If RedanduntIpSira = True Then                   'Redandunt Ip sırası
+        If RedundantIpSira = True Then                   'Redundant Ip sırası
             If ServerIp2Array.Length > 0 Then
                 Dim Sıra As Integer                                 'Redundant list de var mı
                 Sıra = Array.IndexOf(ServerIp2Array, ServerIp2)
-                If Sıra > -1 Then RedanduntIpSira = False
+                If Sıra > -1 Then RedundantIpSira = False
             End If
         Else
             If ServerIpArray.Length > 0 Then
                 Dim Sıra As Integer                                  'List de var mı
                 Sıra = Array.IndexOf(ServerIpArray, ServerIp2)
-                If Sıra > -1 Then RedanduntIpSira = True
+                If Sıra > -1 Then RedundantIpSira = True
             End If
         End If
 

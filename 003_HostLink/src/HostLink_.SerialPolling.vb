@@ -211,24 +211,24 @@ Hata: SendHata()
 
         Byt = New Byte() {0, 0, 0, 0}
 
-        ' Single-word types jump to the Hata label and send one word. 32-bit types fall through to
+        ' Single-word types jump to TekWord and send one word. 32-bit types fall through to
         ' the two-word path.
         If DataGridView2.Rows(YazRowNo(YazSıra)).Cells(5).Value = "Boolean" Then
         ElseIf DataGridView2.Rows(YazRowNo(YazSıra)).Cells(5).Value = "Usigned int16" Then
             Dim widuint As UInt16 = DataGridView2.Rows(YazRowNo(YazSıra)).Cells(7).Value
             Byt = BitConverter.GetBytes(widuint)
-            GoTo Hata
+            GoTo TekWord
 
         ElseIf DataGridView2.Rows(YazRowNo(YazSıra)).Cells(5).Value = "Signed int16" Then
             Dim windword As Int16 = DataGridView2.Rows(YazRowNo(YazSıra)).Cells(7).Value
             Byt = BitConverter.GetBytes(windword)
-            GoTo Hata
+            GoTo TekWord
 
         ElseIf DataGridView2.Rows(YazRowNo(YazSıra)).Cells(5).Value = "Bcd" Then 'BCD
             ' The decimal digits are read as hex digits, so 25 becomes &H25.
             Dim windword As Int16 = Val("&H" & DataGridView2.Rows(YazRowNo(YazSıra)).Cells(7).Value)
             Byt = BitConverter.GetBytes(windword)
-            GoTo Hata
+            GoTo TekWord
 
         ElseIf DataGridView2.Rows(YazRowNo(YazSıra)).Cells(5).Value = "Usigned int32" Then
             Dim tagadr As String() = Split(DataGridView2.Rows(YazRowNo(YazSıra)).Cells(0).Value, ",")
@@ -264,13 +264,13 @@ Hata: SendHata()
             ' The date is sent as a whole number of days since the base DateTime above.
             Dim datedownload As UInt16 = aradate.TotalDays
             Byt = BitConverter.GetBytes(datedownload)
-            GoTo Hata
+            GoTo TekWord
 
         ElseIf DataGridView2.Rows(YazRowNo(YazSıra)).Cells(5).Value = "Long Bcd" Then 'Bcd
             ' As with Bcd, decimal digits are taken as hex: 12345678 becomes &H12345678. Values up
             ' to 9999 have their upper word cleared.
-            Dim laongword As Int32 = Val("&H" & DataGridView2.Rows(YazRowNo(YazSıra)).Cells(7).Value)
-            Byt = BitConverter.GetBytes(laongword)
+            Dim longword As Int32 = Val("&H" & DataGridView2.Rows(YazRowNo(YazSıra)).Cells(7).Value)
+            Byt = BitConverter.GetBytes(longword)
             If DataGridView2.Rows(YazRowNo(YazSıra)).Cells(7).Value <= 9999 Then
                 Byt(2) = 0
                 Byt(3) = 0
@@ -295,25 +295,25 @@ Hata: SendHata()
                 ' bit_word_val. Only the addressed bit changes.
                 Dim rakam As UInt16 = bit_word_val(i)
                 Dim arr() As Byte = BitConverter.GetBytes(rakam) ' word value byte arraye çevrildi
-                Dim nedir As New Collections.BitArray(arr) 'byte arrayyi bitarraye çevirildi
+                Dim bitler As New Collections.BitArray(arr) 'byte arrayyi bitarraye çevirildi
                 Dim strbit As String()
                 strbit = Split(DataGridView2.Rows(YazRowNo(YazSıra)).Cells(3).Value, ".") 'görülen adresin word isminin 2 yare bölüp adım ve bitini ayırıyor
                 If DataGridView2.Rows(YazRowNo(YazSıra)).Cells(7).Value = False Then 'yapılacak değişiklik false ise
-                    nedir(CInt(strbit(1))) = False 'değişklik false isee bit false yapılır
+                    bitler(CInt(strbit(1))) = False 'değişklik false isee bit false yapılır
                 Else
-                    nedir(CInt(strbit(1))) = True 'değişklik true ise bit true yapılır
+                    bitler(CInt(strbit(1))) = True 'değişklik true ise bit true yapılır
                 End If
 
-                Dim desül As UInt16
+                Dim yeniWord As UInt16
                 Dim hesapla As Integer
 
-                desül = 0 'yeni strbit tekrardan hesaplandı
+                yeniWord = 0 'yeni strbit tekrardan hesaplandı
                 For hesapla = 0 To 15 ' plc nun bit değiştirir binden yapılan arraydeki bitler 0 dan 15 yapılan valuye değişir
                     ' Rebuilds the word from its bits. With bits 0 and 3 set, this gives 1 + 8 =
                     ' 9.
-                    desül = desül + Convert.ToByte(nedir(hesapla)).ToString * ((2 ^ hesapla))
+                    yeniWord = yeniWord + Convert.ToByte(bitler(hesapla)).ToString * ((2 ^ hesapla))
                 Next
-                Byt = BitConverter.GetBytes(desül) ' strbit olan değer byte arraye dönüştürüldü
+                Byt = BitConverter.GetBytes(yeniWord) ' strbit olan değer byte arraye dönüştürüldü
                 ' Updates the cached value for all 16 bit entries of the same word, addressed
                 ' ".00" to ".15".
                 For d As Integer = 0 To 15 ' listadaki bit değerlerini değiştirir
@@ -323,7 +323,7 @@ Hata: SendHata()
                         i = Array.IndexOf(bit_word_list, strbit(0) & "." & d)
                     End If
 
-                    If i >= 0 Then bit_word_val(i) = desül
+                    If i >= 0 Then bit_word_val(i) = yeniWord
                 Next
             Else
                 ' A bit address that is not in the cache ends the connection.
@@ -331,7 +331,7 @@ Hata: SendHata()
                 ConOff()
                 Exit Sub
             End If
-Hata:
+TekWord:
             query = hex_tamamla(Hex(Byt(1)), Hex(Byt(0))) 'Gelen değer 2 haneli değil ise başına 0 ekleyerek ulamasını sağlayarak döndürüyor
             SendQuery = SendQuery & query
             ' Only the serial frame gets the checksum, "*" and CR. The network path hands the bare

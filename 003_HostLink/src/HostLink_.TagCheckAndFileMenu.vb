@@ -33,7 +33,7 @@ Partial Public Class HostLink_
             ' it out of both loops, which run to RowCount - TagCheck inclusive.
             If DataGridView1.AllowUserToAddRows = True Then TagCheck = 2
 
-            Dim birList As New ArrayList
+            Dim EkranList As New ArrayList
             Dim TempToolList As New ArrayList
             Dim TempAdress, TempValue As String
 
@@ -43,7 +43,7 @@ Partial Public Class HostLink_
                 ' Names are taken as they stand before this pass. IndexOf returns the first match,
                 ' so the first row with a name passes and each later row with the same name is
                 ' flagged.
-                birList.Add(DataGridView1.Rows(i).Cells(1).Value)
+                EkranList.Add(DataGridView1.Rows(i).Cells(1).Value)
             Next
 
             'load data
@@ -203,7 +203,7 @@ Partial Public Class HostLink_
                 End If
 
                 ' Control for same tag name
-                s = birList.IndexOf(DataGridView1.Rows(i).Cells(1).Value)
+                s = EkranList.IndexOf(DataGridView1.Rows(i).Cells(1).Value)
                 If s > -1 Then
                     If i <> s Then DataGridView1.Rows(i).Cells(1).ErrorText = "Same Tag name detection!"
                 End If
@@ -413,12 +413,12 @@ Partial Public Class HostLink_
         ' 6 Model Table1
         ' 7 value Table1
 
-        Dim П As StreamWriter
+        Dim Yazici As StreamWriter
         Dim kayit As String
         Dim i, s, Satır, Sutun As Integer
         Try
             If SelectNode = 2 Then GroupGotur(TreeView1.SelectedNode.Text)
-            П = My.Computer.FileSystem.OpenTextFileWriter(FileName_, False)
+            Yazici = My.Computer.FileSystem.OpenTextFileWriter(FileName_, False)
             ' The header line is "D¶" then six 0/1 flags in this order: NewButton, Connect,
             ' ToolStrip1 and StatusStrip1 visible, then GroupMenuEnb and DataGridMenuEnb. All on
             ' gives "D¶1¶1¶1¶1¶1¶1¶".
@@ -453,21 +453,21 @@ Partial Public Class HostLink_
                 kayit += "1¶"
             End If
 
-            П.WriteLine(kayit)
+            Yazici.WriteLine(kayit)
 
             ' Tree nodes are written depth first as A, B and C lines, so only three levels are
             ' saved.
             For Satır = 0 To TreeView1.Nodes.Count - 1
                 kayit = "A¶" + TreeView1.Nodes.Item(Satır).Text
-                П.WriteLine(kayit)
+                Yazici.WriteLine(kayit)
 
                 For Sutun = 0 To TreeView1.Nodes.Item(Satır).Nodes.Count - 1
                     kayit = "B¶" + TreeView1.Nodes.Item(Satır).Nodes(Sutun).Text
-                    П.WriteLine(kayit)
+                    Yazici.WriteLine(kayit)
 
                     For i = 0 To TreeView1.Nodes.Item(Satır).Nodes(Sutun).Nodes.Count - 1
                         kayit = "C¶" + TreeView1.Nodes.Item(Satır).Nodes(Sutun).Nodes(i).Text
-                        П.WriteLine(kayit)
+                        Yazici.WriteLine(kayit)
                     Next
                 Next
 
@@ -478,15 +478,15 @@ Partial Public Class HostLink_
                 ' trailing separator.
                 kayit = "Tag¶" & DataGridView2.Rows(Satır).Cells(0).Value & "¶" & DataGridView2.Rows(Satır).Cells(1).Value & "¶" & DataGridView2.Rows(Satır).Cells(2).Value & "¶" & DataGridView2.Rows(Satır).Cells(3).Value & "¶"
                 kayit = kayit & DataGridView2.Rows(Satır).Cells(4).Value & "¶" & DataGridView2.Rows(Satır).Cells(5).Value & "¶" & DataGridView2.Rows(Satır).Cells(6).Value & "¶" & DataGridView2.Rows(Satır).Cells(7).Value
-                П.WriteLine(kayit)
+                Yazici.WriteLine(kayit)
             Next
 
 
-            П.Close()
+            Yazici.Close()
         Catch Ex As Exception
             ' Save errors are reported through GenericErr_ instead of being thrown; the file is
             ' closed first.
-            If П IsNot Nothing Then П.Close()
+            If Yazici IsNot Nothing Then Yazici.Close()
             RaiseEvent GenericErr_(Me, "File Save Error:" + Ex.Message)
         End Try
     End Sub
@@ -495,20 +495,20 @@ Partial Public Class HostLink_
     ''' The returned reader stays open, and the caller must close it.
     ''' </summary>
     Public Function GetStreamReader()
-        On Error GoTo KodA
+        On Error GoTo AnsiOku
 
-        Dim sw As StreamReader = My.Computer.FileSystem.OpenTextFileReader(FileName_)
-        Dim bak As String = sw.ReadLine
-        Dim testname() As String = Split(bak, "¶")
-        sw.Close()
+        Dim sr As StreamReader = My.Computer.FileSystem.OpenTextFileReader(FileName_)
+        Dim Baslik As String = sr.ReadLine
+        Dim Alanlar() As String = Split(Baslik, "¶")
+        sr.Close()
 
         ' The first line is split on ¶. If that gives one field, the file is reopened with
         ' System.Text.Encoding.Default, the system ANSI code page. An empty first line or any
         ' error here takes the same path.
-        If testname.Length > 1 Then
+        If Alanlar.Length > 1 Then
             Return My.Computer.FileSystem.OpenTextFileReader(FileName_)
         Else
-KodA:       Return My.Computer.FileSystem.OpenTextFileReader(FileName_, System.Text.Encoding.Default)
+AnsiOku:       Return My.Computer.FileSystem.OpenTextFileReader(FileName_, System.Text.Encoding.Default)
         End If
     End Function
 

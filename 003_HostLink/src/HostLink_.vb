@@ -133,7 +133,7 @@ Partial Public Class HostLink_
     ''' Both names are String arrays, and both start empty with UBound -1.
     ''' </summary>
     Public ServerIpArray(-1), ServerIp2Array(-1) As String
-    Private RedanduntIpSira As Boolean
+    Private RedundantIpSira As Boolean
     Public LastGoodValueTime(-1) As DateTime
     Private TcpRcv2 As TcpRcv
     Friend SendTcpString As String
