@@ -341,7 +341,7 @@ Multiple:
     End Sub
 
     Private Sub HostLink_1_GenericErr_(ByVal sender As Object, ByVal Message As String) Handles HostLink_1.GenericErr_
-        MsgBox(Message.ToString)
+        MsgBox(Message)
     End Sub
 
     Private Sub HostLink_1_ReadErr_(ByVal sender As Object, ByVal TagId As UInt32) Handles HostLink_1.ReadErr_

@@ -418,7 +418,7 @@ pass2:
 
     Private Sub HostLink_1_GenericErr_(ByVal sender As Object, ByVal Message As String) Handles HostLink_1.GenericErr_
 
-        MsgBox(Message.ToString)
+        MsgBox(Message)
 
     End Sub
 

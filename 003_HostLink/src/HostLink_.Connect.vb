@@ -46,7 +46,7 @@ Partial Public Class HostLink_
         On Error GoTo L0
 
         Dim BitSay As Integer
-        Dim BitSay_, AlanAdı As String
+        Dim AlanAdı As String
         Dim GenericErrStr As String
 
         QueryNo = 1
@@ -116,7 +116,7 @@ Partial Public Class HostLink_
             YazRowNo(i) = -1
         Next
 
-        ''Blok okuma De?erini olu?tur
+        ''Blok okuma Değerini oluştur
         For i = 0 To ReadValueBlok.Length - 1
             ReadValueBlok(i) = True
         Next
@@ -161,7 +161,7 @@ Partial Public Class HostLink_
         SaveButton.Enabled = False
         SaveAs.Enabled = False
 
-        'Grop Say?n? Belirle
+        'Grup Sayısını Belirle
         GroupCnt = 0
         ' Counts the grandchildren of the root node. With no groups the arrays below get bound -1
         ' and are empty.
@@ -196,7 +196,6 @@ Partial Public Class HostLink_
         If fins = False Then
             SerialPort1.ReadTimeout = 0 'Mono's ReadExisting otherwise waits for a byte, and a silent PLC would never time out
             If SerialPort1.IsOpen = False Then SerialPort1.Open()
-            BitSay_ = DataGridView2.Rows(0).Cells(8).Value
             ' Only the first block's command is written here, and Poke is enabled after it.
             SerialPort1.Write(DataGridView2.Rows(0).Cells(8).Value)
             Poke.Enabled = True
@@ -309,48 +308,45 @@ L1:
 
                 Dim Split_(), Split_1() As String
 
-                'ilk okunan adresin son bloga kadar ki say?s?n?n bulunmas?
+                'ilk okunan adresin son bloga kadar ki sayısının bulunması
                 Split_ = Split(DataGridView2.Rows(k).Cells(3).Value, " ")
                 Split_1 = Split(Split_(1), ".")
 
-                'Say artıs? atarken ilk adresin uzunlugunu
-                'al?yoruz.
+                'Say artışı atarken ilk adresin uzunlugunu
+                'alıyoruz.
                 Say = Say + DataGridView2.Rows(k).Cells(9).Value
 
                 'Say + bir sonraki adresin byte sayısı 60'dan büyük
                 'mü yoksa ayrı bir grup mu? sorgulanmaktadır.
                 If Say + DataGridView2.Rows(k + 1).Cells(9).Value > 60 Then
 
-                    'E?er buraya girerse grup de?i?iyor demektir.
+                    'Eğer buraya girerse grup değişiyor demektir.
                     'Ilk okunan adres string ise otomatik olarak noktadan sonra
-                    'sıfırlar tamanlanmaktadır. Bu yüzden "say" de?eri
+                    'sıfırlar tamanlanmaktadır. Bu yüzden "say" değeri
                     'bir artmaktadır.
                     If (Split_1.Length > 1) Then
                         Say = Say + 2
-                    Else
                     End If
 
-                    'Grup de?i?me sorgulanmas?da buna benzer bir mantık
+                    'Grup değişme sorgulanmasında buna benzer bir mantık
                     'uygulanmaktadır.
                 Else
                     ' The block is closed when column 0 or column 1 of the next row differs from
                     ' the block's first row.
                     If DataGridView2.Rows(IlkOkumaSatır).Cells(0).Value <> DataGridView2.Rows(k + 1).Cells(0).Value Then
 
-                        ' E?er buraya girerse grup de?i?iyor demektir.
-                        ' ilk okunan adres string ise grup de?i?ince
-                        ' say de?eri bir artar.
+                        ' Eğer buraya girerse grup değişiyor demektir.
+                        ' ilk okunan adres string ise grup değişince
+                        ' say değeri bir artar.
                         If (Split_1.Length > 1) Then
                             Say = Say + 2
-                        Else
                         End If
                     Else
                         If DataGridView2.Rows(IlkOkumaSatır).Cells(1).Value <> DataGridView2.Rows(k + 1).Cells(1).Value Then
 
-                            'E?er buraya girerse grup de?i?iyor demektir.
+                            'Eğer buraya girerse grup değişiyor demektir.
                             If (Split_1.Length > 1) Then
                                 Say = Say + 2
-                            Else
                             End If
 
                         Else
@@ -359,7 +355,7 @@ L1:
                             ' bir sonraki adresin split edilmesi
                             Split1 = Split(DataGridView2.Rows(k + 1).Cells(3).Value, " ")
 
-                            'Bir sonraki adresin string olup olmadı??na bakılmaktadır
+                            'Bir sonraki adresin string olup olmadığına bakılmaktadır
                             'split edilip dizi boyutu 1 ise string demektir.
                             Split2 = Split(Split1(1), ".")
 
@@ -369,19 +365,19 @@ L1:
                                 If DataGridView2.Rows(k).Cells(9).Value = 2 Then
 
                                     'Ilk okunan adres integer demektir.
-                                    'E?er bir sonraki adres ilkadresin bir fazlası olmuyorsa yanlı?tır.
+                                    'Eğer bir sonraki adres ilkadresin bir fazlası olmuyorsa yanlıştır.
                                     If Split_1(0) + 1 <> Split2(0) Then
                                         GoTo DoğruDeğil
                                     Else
-                                        'E?er eriyorsa string mi yoksa integer m? kontrol edilir.
-                                        'E?er string ise integer oluncaya kadar Say de?eri tutulur.
+                                        'Eğer eriyorsa string mi yoksa integer mı kontrol edilir.
+                                        'Eğer string ise integer oluncaya kadar Say değeri tutulur.
                                         If Split2.Length > 1 Then
                                             Say = Say + 2
                                         End If
                                     End If
                                 Else
-                                    'E?er buraya girerse = datatype biti ayarlamas? unutulmu? demektir.
-                                    'Ya da double word için bir fazlasına eri?iyordur.
+                                    'Eğer buraya girerse = datatype biti ayarlaması unutulmuş demektir.
+                                    'Ya da double word için bir fazlasına erişiyordur.
                                     If Split_1(0) + 2 <> Split2(0) Then
                                         GoTo DoğruDeğil
                                     Else
@@ -391,7 +387,7 @@ L1:
                                     End If
                                 End If
                             Else
-                                'E?er bir sonraki string ise kar??lastırma string olarak yapılmaktadır.
+                                'Eğer bir sonraki string ise karşılaştırma string olarak yapılmaktadır.
                                 If Split2.Length = 1 Then
                                     Say = Say + 2
                                     If Split_1(0) + 1 <> Split2(0) Then
@@ -399,7 +395,7 @@ L1:
                                     End If
 
                                 Else
-                                    'E?er grup de?ismiyorsa 16 bitin ikinci parçasını alan device biti
+                                    'Eğer grup değişmiyorsa 16 bitin ikinci parçasını alan device biti
                                     'kadar saymak gerekir.
                                     If Split_1(0) <> Split2(0) Then
                                         Say = Say + 2
@@ -409,7 +405,7 @@ L1:
                                     End If
                                 End If
                             End If
-                            ' Device bitleri kar??la??tırılıyor
+                            ' Device bitleri karşılaştırılıyor
                             If Mid(DataGridView2.Rows(k).Cells(3).Value, 1, 1) <> Mid(DataGridView2.Rows(k + 1).Cells(3).Value, 1, 1) Then
                                 GoTo DoğruDeğil
 
@@ -451,7 +447,7 @@ DoğruDeğil:
             If Not fins Then
                 ' The serial form carries the checksum, "*" and CR. The FINS form is the bare
                 ' command.
-                DataGridView2.Rows(IlkOkumaSatır).Cells(8).Value = Arac & Checksum(Arac) & "*" & Chr(13)
+                DataGridView2.Rows(IlkOkumaSatır).Cells(8).Value = Arac & Checksum(Arac) & "*" & vbCr
             Else
                 DataGridView2.Rows(IlkOkumaSatır).Cells(8).Value = Arac
             End If
@@ -496,7 +492,7 @@ Doğru:
     End Function
 
     Public Function IlkSatır(ByVal StartRow As Integer)
-        'bit-word-type hesaplama bo?luk kar??la?t?r
+        'bit-word-type hesaplama boşluk karşılaştır
         Dim Address, Arac As String
         Dim Sonuc As Integer
         Dim Split_(), Split_1() As String

@@ -78,7 +78,6 @@ Partial Public Class HostLink_
                 End If
                 DEleToolStripMenuItem.Enabled = True
                 StationPropertiesTool.Enabled = True
-                Dim ks() As String = Split(Ns, "'")
             End If
             If TreeView1.SelectedNode.Level = 2 Then
                 Group.Visible = True
@@ -227,7 +226,7 @@ Sec:
         NetProperties.RadioButton5.Checked = True
         NetProperties.ComboBox1.Items.Clear()
         For Each pname As String In SerialPort.GetPortNames()
-            NetProperties.ComboBox1.Items.Add(pname.ToString())
+            NetProperties.ComboBox1.Items.Add(pname)
         Next
         If NetProperties.ComboBox1.Items.Count > 0 Then NetProperties.ComboBox1.SelectedIndex = 0
         ' This throws unless ComboBox2 has at least four items, and ComboBox3 and ComboBox4 at
@@ -298,7 +297,7 @@ Sec:
         Dim NetStr3 As String() = Split(NetStr2(1), ",")
         NetProperties.ComboBox1.Items.Clear()
         For Each pname As String In SerialPort.GetPortNames()
-            NetProperties.ComboBox1.Items.Add(pname.ToString())
+            NetProperties.ComboBox1.Items.Add(pname)
         Next
         If NetStr2(0) = "Host Link" Then
             NetProperties.RadioButton5.Checked = True

@@ -80,7 +80,7 @@ Partial Public Class HostLink_
                         StationInf = Split(RTU(1), ",")
                         ' Val reads the leading digits and gives 0 for text with none. An unknown
                         ' station also returns 0, so the two cases look the same to the caller.
-                        Return CUShort(Val((StationInf(0))))                        'Cevrilecek string ile String' in sayisal degeri alindi
+                        Return CUShort(Val(StationInf(0)))                       'Cevrilecek string ile String' in sayisal degeri alindi
                     End If
                 Next
             End If
@@ -153,7 +153,7 @@ Partial Public Class HostLink_
                     RTU = Split(TreeView1.Nodes(0).Nodes(i).Text, "'")          'String uc nokantadan bolundu.
                     If RTU(0) = StationName Then
                         StationInf = Split(RTU(1), ",")
-                        Return CUShort(Val((StationInf(1))))                        'Cevrilecek string ile String' in sayisal degeri alindi
+                        Return CUShort(Val(StationInf(1)))                       'Cevrilecek string ile String' in sayisal degeri alindi
                     End If
                 Next
             End If
@@ -212,11 +212,6 @@ Partial Public Class HostLink_
 
 
         Dim I As Integer
-
-        ' Grup komut degerini Gruptan Gotur'e uygun duzenle
-
-        Dim GrupMin As Integer = DataGridView2.RowCount() - 1
-        If GrupMin < 0 Then GrupMin = 0
 
         ' The result is indexed (column, row): mat(c, r) holds column c of grid row r, for columns
         ' 0 through 6.
@@ -473,7 +468,6 @@ Partial Public Class HostLink_
                 Me.SplitContainer1.Location = Backup
             End If
             Me.Refresh()
-            Exit Property
         End Set
     End Property
 

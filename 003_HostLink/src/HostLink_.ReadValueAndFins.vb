@@ -44,8 +44,7 @@ Partial Public Class HostLink_
 
                 PinVal16 = BitConverter.ToUInt16(WordBytes, 2)            ' array de okunan 16 bit sayı
 
-                Dim index As Integer = -1
-                index = Array.IndexOf(bit_word_list, DataGridView2.Rows(RowNo_).Cells(3).Value)  'Bool word ise list de ara word mü diye
+                Dim index As Integer = Array.IndexOf(bit_word_list, DataGridView2.Rows(RowNo_).Cells(3).Value)  'Bool word ise list de ara word mü diye
                 If index >= 0 Then
                     bit_word_val(index) = PinVal16    'Bir önceki preview 16 bitlik word verisini kullan
                 End If
@@ -80,7 +79,7 @@ Diger1:
             ElseIf DataGridView2.Rows(RowNo_).Cells(5).Value = "Date" Then   'script functions in Long Integers (4 bytes) yöntemi ile Date + Time, UK Date
                 BasDate = New DateTime(1990, 1, 1)      'seçilebilir basdate de olmalı
                 BasDate = BasDate.AddDays(BitConverter.ToUInt16(WordBytes, 2))
-                pinval = BasDate.ToShortDateString.ToString
+                pinval = BasDate.ToShortDateString
                 ByteLastPos = ByteLastPos + 2
             Else
                 WordBytes(1) = ByteRead(3 + ByteLastPos + 2)   'array ye okunan datayı yaz 3.byte
@@ -344,9 +343,7 @@ UdpHataVar:
             MsgByte(10) = 1                       'Write 1
             MsgByte(11) = 2                       'Memory Area (1 = PLC memory)
         End If
-        Dim tcp_string As String = Mid(SendTcpString, 6, 4)                              'Sorgu adres stringi F200 gibi.
-        Dim D_adres As UInt16 = Val(tcp_string)
-        ReDim Value16(1)
+        Dim D_adres As UInt16 = Val(Mid(SendTcpString, 6, 4))                            'Sorgu adres stringi F200 gibi.
         Value16 = BitConverter.GetBytes(D_adres)            'Byte array değişkenine çevir.
         MsgByte(13) = Value16(1)
         MsgByte(14) = Value16(0)                            '2,3 byte adres
@@ -384,8 +381,7 @@ UdpHataVar:
                 Case 8
                     ReDim Preserve MsgByte(21)                                          'Word için long word sorguisu gönder. F31.5 için 
                     Dim pos As UInt32 = "&H" & Mid(SendTcpString, 10, 8)                'CIO3185,5 yani 3185 word. dallanma hesaplanıyor. 
-                    Dim value1() As Byte = New Byte() {0, 0, 0, 0}                      'yasak işlem olduğu için direk memaery aea long word yaz
-                    value1 = BitConverter.GetBytes(pos)                                 'F adresine doğru byte sahra formatında yaz.
+                    Dim value1() As Byte = BitConverter.GetBytes(pos)                   'yasak işlem olduğu için direk memaery aea long word yaz
                     MsgByte(17) = &H2
                     MsgByte(18) = value1(3)
                     MsgByte(19) = value1(2)

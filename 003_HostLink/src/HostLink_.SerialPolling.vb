@@ -98,7 +98,6 @@ Partial Public Class HostLink_
         End If
         BytCntOnc_ = RcvStr.Length 'Bir önceki gelen byte sayısı
         'Beklenen byte sayısına ulaşılınca
-        Dim bytsay As Integer = DataGridView2.Rows(RowNo_).Cells(9).Value
         ' A read reply is complete once it holds Cells(9) * 2 + 11 characters. With Cells(9) = 2,
         ' that is 15 characters. Until then the tick exits and waits for more data.
         If DataGridView2.Rows(RowNo_).Cells(9).Value * 2 + 11 <= RcvStr.Length Then
@@ -231,12 +230,10 @@ Hata: SendHata()
             GoTo TekWord
 
         ElseIf DataGridView2.Rows(YazRowNo(YazSıra)).Cells(5).Value = "Usigned int32" Then
-            Dim tagadr As String() = Split(DataGridView2.Rows(YazRowNo(YazSıra)).Cells(0).Value, ",")
             Dim widuint As UInt32 = DataGridView2.Rows(YazRowNo(YazSıra)).Cells(7).Value
             Byt = BitConverter.GetBytes(widuint)
 
         ElseIf DataGridView2.Rows(YazRowNo(YazSıra)).Cells(5).Value = "Signed int32" Then 'Long
-            Dim tagadr As String() = Split(DataGridView2.Rows(YazRowNo(YazSıra)).Cells(0).Value, ",")
             Dim widint As Int32 = DataGridView2.Rows(YazRowNo(YazSıra)).Cells(7).Value
             Byt = BitConverter.GetBytes(widint)
 
@@ -255,10 +252,9 @@ Hata: SendHata()
             todword = todword + second(0) * 1000
             todword = todword + second(1)
             Byt = BitConverter.GetBytes(todword)
-            Dim tagadr As String() = Split(DataGridView2.Rows(YazRowNo(YazSıra)).Cells(0).Value, ",")
 
         ElseIf DataGridView2.Rows(YazRowNo(YazSıra)).Cells(5).Value = "Date" Then ' Date Dahili Tag word 3 
-            Dim baslangıc As New DateTime(627667488000000000)
+            Dim baslangıc As New DateTime(1990, 1, 1)
             Dim seçilidate As DateTime = DataGridView2.Rows(YazRowNo(YazSıra)).Cells(7).Value
             Dim aradate As TimeSpan = seçilidate - baslangıc
             ' The date is sent as a whole number of days since the base DateTime above.
@@ -275,7 +271,6 @@ Hata: SendHata()
                 Byt(2) = 0
                 Byt(3) = 0
             End If
-            Dim tagadr As String() = Split(DataGridView2.Rows(YazRowNo(YazSıra)).Cells(0).Value, ",")
 
         Else
 
@@ -288,7 +283,6 @@ Hata: SendHata()
 
         Dim i As Integer = -1
         If DataGridView2.Rows(YazRowNo(YazSıra)).Cells(5).Value = "Boolean" Then 'Bit için
-            i = -1
             i = Array.IndexOf(bit_word_list, DataGridView2.Rows(YazRowNo(YazSıra)).Cells(3).Value) 'görülen adres kayıldataların hangi satırda olduğunun arraye kayıt
             If i >= 0 Then
                 ' Bit writes are read-modify-write on the cached word value from bit_word_list /
@@ -337,7 +331,7 @@ TekWord:
             ' Only the serial frame gets the checksum, "*" and CR. The network path hands the bare
             ' string to SendTcpString.
             If fins = False Then
-                SendQuery = SendQuery & Checksum(SendQuery) & "*" & Chr(13)
+                SendQuery = SendQuery & Checksum(SendQuery) & "*" & vbCr
             End If
         Else 'Işlemler Long için
 
@@ -348,7 +342,7 @@ TekWord:
             query = hex_tamamla(Hex(Byt(3)), Hex(Byt(2)))
             SendQuery = SendQuery & query
             If fins = False Then
-                SendQuery = SendQuery & Checksum(SendQuery) & "*" & Chr(13)
+                SendQuery = SendQuery & Checksum(SendQuery) & "*" & vbCr
             End If
         End If
         If fins = False Then
@@ -362,17 +356,13 @@ TekWord:
     ''' Pads each byte's hex text to two characters and joins them, so ("A", "5") becomes "0A05".
     ''' </summary>
     Public Function hex_tamamla(ByVal str1 As String, ByVal str2 As String) As Object 'Gelen byte değer kısımları toplanıp 4 rakamlı 1 değer haline getiriliyor
-        Dim strr1, strr2, strson As String
-        strr1 = str1
-        strr2 = str2
-        Do Until strr1.Length >= 2
-            strr1 = "0" & strr1
+        Do Until str1.Length >= 2
+            str1 = "0" & str1
         Loop
-        Do Until strr2.Length >= 2
-            strr2 = "0" & strr2
+        Do Until str2.Length >= 2
+            str2 = "0" & str2
         Loop
-        strson = strr1 & strr2
-        Return strson
+        Return str1 & str2
     End Function
 
     Private Sub SendHata(Optional ByVal timoutdan As Boolean = False)

@@ -389,7 +389,6 @@ Partial Public Class HostLink_
         DataGridView1.Rows.Clear()
         DataGridView2.Rows.Clear()
         TreeView1.Nodes.Clear()
-        FileName_ = ""
         FileName_ = OpenFileDialog1.FileName
         KayitGetir()
     End Sub
@@ -415,7 +414,7 @@ Partial Public Class HostLink_
 
         Dim Yazici As StreamWriter
         Dim kayit As String
-        Dim i, s, Satır, Sutun As Integer
+        Dim i, Satır, Sutun As Integer
         Try
             If SelectNode = 2 Then GroupGotur(TreeView1.SelectedNode.Text)
             Yazici = My.Computer.FileSystem.OpenTextFileWriter(FileName_, False)

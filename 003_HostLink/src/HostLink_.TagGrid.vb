@@ -126,13 +126,13 @@ Partial Public Class HostLink_
                         End If
                     End If
                     ' Ctrl+C, Ctrl+X and Ctrl+V reach KeyPress as characters 3, 24 and 22.
-                    If Me.Asc(CChar(e.KeyChar.ToString)) = "3" Then
+                    If Me.Asc(e.KeyChar) = "3" Then
                         CopyToolStripMenuItem.PerformClick()
                     End If
-                    If Me.Asc(CChar(e.KeyChar.ToString)) = "24" Then
+                    If Me.Asc(e.KeyChar) = "24" Then
                         CutToolStripMenuItem.PerformClick()
                     End If
-                    If Me.Asc(CChar(e.KeyChar.ToString)) = "22" Then
+                    If Me.Asc(e.KeyChar) = "22" Then
                         PasteToolStripMenuItem.PerformClick()
                     End If
                 End If
@@ -248,7 +248,7 @@ reset:
     End Sub
 
     Public Function TagNameBul()
-        Dim sayi, TagName As String
+        Dim sayi As String
         Dim max As Integer
         Dim HostMax As Integer
         Dim NotAvamax As Integer
@@ -284,9 +284,9 @@ reset:
         Next
         For i = 0 To NotAvaTagName.Count - 1
             If NotAvaTagName(i) <> "" Then
-                If NotAvaTagName(i).ToString.StartsWith("Tag_") Then
-                    If NotAvaTagName(i).ToString.Length > 4 Then
-                        sayi = Mid(NotAvaTagName(i), 5, NotAvaTagName(i).ToString.Length - 4)
+                If NotAvaTagName(i).StartsWith("Tag_") Then
+                    If NotAvaTagName(i).Length > 4 Then
+                        sayi = Mid(NotAvaTagName(i), 5, NotAvaTagName(i).Length - 4)
                         If IsNumeric(sayi) Then
                             If sayi > NotAvamax Then
                                 NotAvamax = sayi
@@ -301,18 +301,15 @@ reset:
         ' name has a numeric suffix, the result is "Tag_1".
         If max >= HostMax Then
             If max >= NotAvamax Then
-                TagName = "Tag_" & max + 1
-                Return TagName
+                Return "Tag_" & max + 1
             End If
         End If
         If HostMax >= max Then
             If HostMax >= NotAvamax Then
-                TagName = "Tag_" & HostMax + 1
-                Return TagName
+                Return "Tag_" & HostMax + 1
             End If
         End If
-        TagName = "Tag_" & NotAvamax + 1
-        Return TagName
+        Return "Tag_" & NotAvamax + 1
     End Function
 
 End Class

@@ -10,7 +10,6 @@ Partial Public Class HostLink_
         Dim MinString As String
         Dim MaxString As String
         Dim a As Integer
-        Dim Sayac As Integer
         Dim TarihSayf As Date
         Dim FloatDeger As Single
 
@@ -62,7 +61,6 @@ Partial Public Class HostLink_
                     integer_kontrol = False
                 ElseIf IsNumeric(textt) Then
                     Try
-                        Sayac = 0
                         ' The text is rounded to single precision and re-formatted in the current
                         ' culture, so "3.14159265" is stored as "3.141593".
                         FloatDeger = CSng(textt)
@@ -267,7 +265,7 @@ Partial Public Class HostLink_
                 IntSec = IntSec - 1
             End If
             IntMiliSec = CShort(TotalMiliSec - (IntSec * 1000) - (IntMin * 60000) - (Inthour * 3600000))
-            Return Inthour & AyracTime & IntMin & AyracTime & IntSec & "." & CStr(CInt(IntMiliSec))           'Tagların girildiği textbox'a aktarılıyor
+            Return Inthour & AyracTime & IntMin & AyracTime & IntSec & "." & IntMiliSec           'Tagların girildiği textbox'a aktarılıyor
         End If
     End Function
 
@@ -313,9 +311,9 @@ Partial Public Class HostLink_
         IntMiliSec = CShort(TotalMiliSec - (IntSec * 1000) - (IntMin * 60000) - (Inthour * 3600000) - (IntDay * 86400000))
 
         If Negatif = False Then
-            Return IntDay & AyracTime & Inthour & AyracTime & IntMin & AyracTime & IntSec & "." & CStr(CInt(IntMiliSec))           'Tagların girildiği textbox'a aktarılıyor
+            Return IntDay & AyracTime & Inthour & AyracTime & IntMin & AyracTime & IntSec & "." & IntMiliSec           'Tagların girildiği textbox'a aktarılıyor
         Else
-            Return "-" & IntDay & AyracTime & Inthour & AyracTime & IntMin & AyracTime & IntSec & "." & CStr(CInt(IntMiliSec))           'Tagların girildiği textbox'a aktarılıyor
+            Return "-" & IntDay & AyracTime & Inthour & AyracTime & IntMin & AyracTime & IntSec & "." & IntMiliSec           'Tagların girildiği textbox'a aktarılıyor
         End If
     End Function
 
@@ -392,7 +390,7 @@ Partial Public Class HostLink_
         d = d - 1
         ' Rows are removed from the highest index down so the indices still to be removed stay
         ' valid.
-        For i = 0 To d - 0
+        For i = 0 To d
             DataGridView2.Rows.Remove(DataGridView2.Rows(satirno(d - i)))
         Next
         ' With no matching rows, the new rows are appended at the end.
