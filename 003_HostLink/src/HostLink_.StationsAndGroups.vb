@@ -263,8 +263,8 @@ kontrol:
 again:
         index_ = index_ + 1
         name = first_name + CStr(index_)
-        For i = 0 To TreeView1.Nodes.Count - 1 'Stationlar
-            For j = 0 To TreeView1.Nodes(i).Nodes.Count - 1 'Ağlar
+        For i = 0 To TreeView1.Nodes.Count - 1 'Ağlar
+            For j = 0 To TreeView1.Nodes(i).Nodes.Count - 1 'Stationlar
                 For k = 0 To TreeView1.Nodes(i).Nodes(j).Nodes.Count - 1 'Groupler
                     name_delim_ = Split(TreeView1.Nodes(i).Nodes(j).Nodes(k).Text, "'")
                     If name = name_delim_(0) Then GoTo again
@@ -284,8 +284,8 @@ again:
         If isim = name_delim_(0) Then
             Return True
         Else
-            For i = 0 To TreeView1.Nodes.Count - 1 'istasyon
-                For j = 0 To TreeView1.Nodes(i).Nodes.Count - 1 'ag
+            For i = 0 To TreeView1.Nodes.Count - 1 'ag
+                For j = 0 To TreeView1.Nodes(i).Nodes.Count - 1 'istasyon
                     For k = 0 To TreeView1.Nodes(i).Nodes(j).Nodes.Count - 1 'group
                         name_delim_ = Split(TreeView1.Nodes(i).Nodes(j).Nodes(k).Text, "'")
                         If isim = name_delim_(0) Then

@@ -9,11 +9,7 @@ Partial Public Class HostLink_
     'UserControl overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        ' Try/Finally makes MyBase.Dispose run even if disposing the component list throws, so the
-        ' control's own handle and resources are still released.
         Try
-            ' disposing is False on the finalizer path, where other managed objects must not be
-            ' touched, so the component list is disposed only on an explicit Dispose call.
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
@@ -45,22 +41,12 @@ Partial Public Class HostLink_
     Dim QueryNo As Integer
     Dim GroupMenuEnb As Boolean = True     'grupa main menu için
     Dim DataGridMenuEnb As Boolean = True     'tag list menüsü için
-    ''' <summary>
-    ''' Both names are Char. They hold Chr(0) until something assigns them.
-    ''' </summary>
     Private Ayrac, AyracTime As Char
 
-    ''' <summary>
-    ''' A VB bound of (1) declares two elements, indices 0 and 1, not one.
-    ''' </summary>
     Dim GroupCycle(1) As Integer
     Dim GroupFirstRow(1) As Integer
     Dim first As Boolean
 
-    ''' <summary>
-    ''' Byte holds only 0 to 255. Under VB's default checked arithmetic, counting past 255 raises an
-    ''' OverflowException instead of wrapping.
-    ''' </summary>
     Dim GroupCnt As Byte         'group queue sayısı
     Dim GroupCycCnt As Byte      'group quse sayısını tick ile bulmak için 
     Dim GroupEnable(1) As Boolean
@@ -69,9 +55,6 @@ Partial Public Class HostLink_
     Dim RowNo_ As Integer    ' treeview da renk degistirmek icin LookUp fonksiyonu çalıstıgında degeri doldurulur
     Dim Senkron(1) As Integer      'seçili grup için sonraki roeno (GroupFirstRow ile aynı anda atanır)
     Dim SenkronBlok As Boolean   ' senkron yazım için 
-    ''' <summary>
-    ''' (0) declares one element at index 0, not an empty array.
-    ''' </summary>
     Private YazVar(0) As Boolean        'Writetag deki senkron islem için her cycleda güncelenen taglerden var ise 
     Private YazRowNo(0) As Integer           ' indexi. senkron taglerde en kalabalıgına gore atanır
     Private YazSıra As Integer
@@ -89,9 +72,6 @@ Partial Public Class HostLink_
     Friend PollTime As UInt16
     Friend TimeOutTime As UInt16
     Dim PollSyc_ As UInt16
-    ''' <summary>
-    ''' Query(9) holds ten characters, indices 0 to 9.
-    ''' </summary>
     Dim Query(9) As Char
     Dim BytCntOnc_ As Byte
     Friend FailRepeat As Byte
@@ -106,14 +86,7 @@ Partial Public Class HostLink_
     Dim bit_word_val(0) As UShort
 
     Friend IpAdr As String
-    ''' <summary>
-    ''' UInt16 covers exactly the 0 to 65535 port range, so no negative or out-of-range port can be
-    ''' held.
-    ''' </summary>
     Friend UdpPort As UInt16
-    ''' <summary>
-    ''' Each address field is a Byte, so only 0 to 255 can be stored.
-    ''' </summary>
     Friend PlcNetAdr As Byte
     Friend PlcNodeAdr As Byte
     Friend PlcUnitAdr As Byte
@@ -121,17 +94,10 @@ Partial Public Class HostLink_
     Friend PcNodeAdr As Byte
     Friend fins As Boolean
 
-    ''' <summary>
-    ''' A bound of -1 declares an empty array with Length 0 and UBound -1. A For loop from 0 to
-    ''' UBound runs zero times until ReDim gives it elements.
-    ''' </summary>
     Private RowsErr(-1) As Boolean
 
     Public CommErr As Boolean
 
-    ''' <summary>
-    ''' Both names are String arrays, and both start empty with UBound -1.
-    ''' </summary>
     Public ServerIpArray(-1), ServerIp2Array(-1) As String
     Private RedundantIpSira As Boolean
     Public LastGoodValueTime(-1) As DateTime
@@ -139,15 +105,8 @@ Partial Public Class HostLink_
     Friend SendTcpString As String
     Friend TcpNext As Boolean
 
-    ''' <summary>
-    ''' Both counters are Long, so they are 64-bit and will not overflow at the Integer limit on
-    ''' long runs.
-    ''' </summary>
     Friend BadCountTcp, GoodCountTcp As Long
 
-    ''' <summary>
-    ''' A bound of 512 gives 513 bytes, indices 0 to 512.
-    ''' </summary>
     Friend RcvByte(512) As Byte   'burasi önemli eski hostlink kodundan farkı
     Dim HbError As Boolean
     Friend ServerId As Byte
@@ -174,10 +133,6 @@ Partial Public Class HostLink_
     ''' </summary>
     Dim DerlemeZaman As DateTime = Now()
 
-    ''' <summary>
-    ''' Controls and WithEvents handlers are wired only inside InitializeComponent, so nothing may
-    ''' touch them before this call.
-    ''' </summary>
     Public Sub New()
         InitializeComponent()
     End Sub

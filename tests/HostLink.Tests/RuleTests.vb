@@ -1,4 +1,4 @@
-''' <summary>The rules the editing jobs rest on: tag checks, value checks, names and row order.</summary>
+''' <summary>The rules editing rests on: tag checks, value checks, names and row order.</summary>
 Public Class RuleTests
     Inherits UiTest
 
