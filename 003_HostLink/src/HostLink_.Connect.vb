@@ -35,7 +35,7 @@ Partial Public Class HostLink_
         ' bytes actually written.
         SerialPort1.Encoding = System.Text.Encoding.Default
 
-        Ayrac = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator.ToString
+        Ayrac = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
         AyracTime = CultureInfo.CurrentCulture.DateTimeFormat.TimeSeparator
 
         DataGridView1.RowHeadersWidth = 50
