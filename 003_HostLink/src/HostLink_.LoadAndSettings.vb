@@ -5,7 +5,7 @@ Partial Public Class HostLink_
     Private Sub KayitGetir()
 
         Dim A, B, I As Integer
-        Dim JF As System.Drawing.Point
+        Dim Konum As System.Drawing.Point
 
         Try
             Acılıs()
@@ -54,9 +54,9 @@ Partial Public Class HostLink_
                         End If
                         ' The tool strip takes 25 pixels at the top and the status strip 22 at the
                         ' bottom. Example: with a height of 300 and both shown, the container is
-                        ' 253 high at Y=25. JF is still (0,0) in the hidden case.
+                        ' 253 high at Y=25. Konum is still (0,0) in the hidden case.
                         If ToolStrip1.Visible = False Then   ' toolstrip gorunmuyorsa hostlinkin ekranda yerini düzenle
-                            SplitContainer1.Location = JF
+                            SplitContainer1.Location = Konum
                             If StatusStrip1.Visible Then
                                 SplitContainer1.Height = Me.Height - 22
                             Else
@@ -68,8 +68,8 @@ Partial Public Class HostLink_
                             Else
                                 SplitContainer1.Height = Me.Height - 25
                             End If
-                            JF.Y = 25
-                            SplitContainer1.Location = JF
+                            Konum.Y = 25
+                            SplitContainer1.Location = Konum
                         End If
                         If Alanlar(5) = 0 Then                          ' group menu
                             GroupMenuEnb = False

@@ -159,46 +159,46 @@ Sec:
         NodeOld_ = TreeView1.SelectedNode.Text
     End Sub
     Private Sub NetworkGetir()
-        Dim dp As Integer = 1
+        Dim EK As Integer = 1
         ' With AllowUserToAddRows on, the new-row placeholder is last and Rows.Add inserts above
         ' it. For example, after the add RowCount is 3 and the new row is index 1, which is
         ' RowCount - 2.
-        If DataGridView1.AllowUserToAddRows = True Then dp = 2
+        If DataGridView1.AllowUserToAddRows = True Then EK = 2
         For i As Integer = 0 To DataGridView2.RowCount - 1
             DataGridView1.Rows.Add()
             ' DataGridView2 columns 3 to 7 map to grid columns 0 to 4. Error text is copied for
             ' every column except grid column 3.
-            DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(0).Value = DataGridView2.Rows(i).Cells(3).Value
-            DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(1).Value = DataGridView2.Rows(i).Cells(4).Value
-            DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(2).Value = DataGridView2.Rows(i).Cells(5).Value
-            DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(3).Value = DataGridView2.Rows(i).Cells(6).Value
-            DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(4).Value = DataGridView2.Rows(i).Cells(7).Value
-            DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(0).ErrorText = DataGridView2.Rows(i).Cells(3).ErrorText
-            DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(1).ErrorText = DataGridView2.Rows(i).Cells(4).ErrorText
-            DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(2).ErrorText = DataGridView2.Rows(i).Cells(5).ErrorText
-            DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(4).ErrorText = DataGridView2.Rows(i).Cells(7).ErrorText
+            DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(0).Value = DataGridView2.Rows(i).Cells(3).Value
+            DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(1).Value = DataGridView2.Rows(i).Cells(4).Value
+            DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(2).Value = DataGridView2.Rows(i).Cells(5).Value
+            DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(3).Value = DataGridView2.Rows(i).Cells(6).Value
+            DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(4).Value = DataGridView2.Rows(i).Cells(7).Value
+            DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(0).ErrorText = DataGridView2.Rows(i).Cells(3).ErrorText
+            DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(1).ErrorText = DataGridView2.Rows(i).Cells(4).ErrorText
+            DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(2).ErrorText = DataGridView2.Rows(i).Cells(5).ErrorText
+            DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(4).ErrorText = DataGridView2.Rows(i).Cells(7).ErrorText
         Next
         If Connect.Enabled = False Then SenkronYap()
     End Sub
     Private Sub StationGetir(ByVal StationName As String)
-        Dim dp As Integer = 1
-        If DataGridView1.AllowUserToAddRows = True Then dp = 2
+        Dim EK As Integer = 1
+        If DataGridView1.AllowUserToAddRows = True Then EK = 2
         For i As Integer = 0 To DataGridView2.RowCount - 1
             ' Column 0 must hold the full station node text, including the part after the
             ' apostrophe, because the whole node text is passed in.
             If StationName = DataGridView2.Rows(i).Cells(0).Value Then
 
                 DataGridView1.Rows.Add()
-                DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(0).Value = DataGridView2.Rows(i).Cells(3).Value
-                DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(1).Value = DataGridView2.Rows(i).Cells(4).Value
-                DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(2).Value = DataGridView2.Rows(i).Cells(5).Value
-                DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(3).Value = DataGridView2.Rows(i).Cells(6).Value
-                DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(4).Value = DataGridView2.Rows(i).Cells(7).Value
+                DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(0).Value = DataGridView2.Rows(i).Cells(3).Value
+                DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(1).Value = DataGridView2.Rows(i).Cells(4).Value
+                DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(2).Value = DataGridView2.Rows(i).Cells(5).Value
+                DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(3).Value = DataGridView2.Rows(i).Cells(6).Value
+                DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(4).Value = DataGridView2.Rows(i).Cells(7).Value
 
-                DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(0).ErrorText = DataGridView2.Rows(i).Cells(3).ErrorText
-                DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(1).ErrorText = DataGridView2.Rows(i).Cells(4).ErrorText
-                DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(2).ErrorText = DataGridView2.Rows(i).Cells(5).ErrorText
-                DataGridView1.Rows(DataGridView1.RowCount - dp).Cells(4).ErrorText = DataGridView2.Rows(i).Cells(7).ErrorText
+                DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(0).ErrorText = DataGridView2.Rows(i).Cells(3).ErrorText
+                DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(1).ErrorText = DataGridView2.Rows(i).Cells(4).ErrorText
+                DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(2).ErrorText = DataGridView2.Rows(i).Cells(5).ErrorText
+                DataGridView1.Rows(DataGridView1.RowCount - EK).Cells(4).ErrorText = DataGridView2.Rows(i).Cells(7).ErrorText
             End If
         Next
         If Connect.Enabled = False Then SenkronYap()

@@ -442,13 +442,13 @@ Partial Public Class HostLink_
         End Get
 
         Set(ByVal value As Boolean)
-            ' Backup starts at (0,0). The split container sits at the top when the tool strip is
+            ' Konum starts at (0,0). The split container sits at the top when the tool strip is
             ' hidden and at Y = 25 when it is shown.
-            Dim Backup As New System.Drawing.Point
+            Dim Konum As New System.Drawing.Point
             Me.ToolStrip1.Visible = value
 
             If value = False Then
-                Me.SplitContainer1.Location = Backup
+                Me.SplitContainer1.Location = Konum
                 If StatusStrip1.Visible Then
                     Me.SplitContainer1.Height = Me.Height - 22
                 Else
@@ -464,8 +464,8 @@ Partial Public Class HostLink_
                     Me.SplitContainer1.Height = Me.Height - 25
                 End If
 
-                Backup.Y = 25
-                Me.SplitContainer1.Location = Backup
+                Konum.Y = 25
+                Me.SplitContainer1.Location = Konum
             End If
             Me.Refresh()
         End Set

@@ -251,10 +251,10 @@ Devam:
                 Sıra = Array.IndexOf(ServerIpArray, ServerIp2)
                 If Sıra > -1 Then
                     ServerIp2 = ServerIp2Array(Sıra)
-                    Dim ıpstr() As String = Split(ServerIp2, ":")
-                    If ıpstr.Length > 1 Then
-                        ServerIp = ıpstr(0)
-                        PORT = ıpstr(1)
+                    Dim IpPort() As String = Split(ServerIp2, ":")
+                    If IpPort.Length > 1 Then
+                        ServerIp = IpPort(0)
+                        PORT = IpPort(1)
                     End If
                 End If
             End If

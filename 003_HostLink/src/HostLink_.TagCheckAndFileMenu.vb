@@ -11,7 +11,7 @@ Partial Public Class HostLink_
     Public Event GenericErr As GenericErr_EventHandler
 
     Private Sub HataKontrol()
-        Dim i, s, satırSayısı, TagCheck As Integer
+        Dim i, s, satırSayısı, EK As Integer
         Dim adresTurFormat As String
         Dim word1, TopNode, hedef As String()
         Dim ValueOk As Boolean
@@ -28,17 +28,17 @@ Partial Public Class HostLink_
         ' When Connect is enabled the whole grid is checked and the sub ends at Exit Sub.
         ' Otherwise only the cell at row and col is checked, and only when col is 4.
         If Connect.Enabled = True Then
-            TagCheck = 1
+            EK = 1
             ' With user row adding on, the grid shows an empty new row last. Subtracting 2 keeps
-            ' it out of both loops, which run to RowCount - TagCheck inclusive.
-            If DataGridView1.AllowUserToAddRows = True Then TagCheck = 2
+            ' it out of both loops, which run to RowCount - EK inclusive.
+            If DataGridView1.AllowUserToAddRows = True Then EK = 2
 
             Dim EkranList As New ArrayList
             Dim TempToolList As New ArrayList
             Dim TempAdress, TempValue As String
 
             ' Control of Screen
-            satırSayısı = DataGridView1.RowCount - TagCheck ' added and last line protection
+            satırSayısı = DataGridView1.RowCount - EK ' added and last line protection
             For i = 0 To satırSayısı
                 ' Names are taken as they stand before this pass. IndexOf returns the first match,
                 ' so the first row with a name passes and each later row with the same name is
@@ -53,7 +53,7 @@ Partial Public Class HostLink_
 
 
             ' Control of Screen
-            satırSayısı = DataGridView1.RowCount - TagCheck ' added and last line protection
+            satırSayısı = DataGridView1.RowCount - EK ' added and last line protection
             For i = 0 To satırSayısı
 
                 TempValue = ""
