@@ -382,7 +382,7 @@ UdpHataVar:
                     ReDim Preserve MsgByte(21)                                          'Word için long word sorguisu gönder. F31.5 için 
                     Dim pos As UInt32 = "&H" & Mid(SendTcpString, 10, 8)                'CIO3185,5 yani 3185 word. dallanma hesaplanıyor. 
                     Dim value1() As Byte = BitConverter.GetBytes(pos)                   'yasak işlem olduğu için direk memaery aea long word yaz
-                    MsgByte(17) = &H2
+                    MsgByte(17) = &H2                                                   'F adresine doğru byte sahra formatında yaz.
                     MsgByte(18) = value1(3)
                     MsgByte(19) = value1(2)
                     MsgByte(20) = value1(1)

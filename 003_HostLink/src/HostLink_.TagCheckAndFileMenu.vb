@@ -507,7 +507,7 @@ Partial Public Class HostLink_
         If Alanlar.Length > 1 Then
             Return My.Computer.FileSystem.OpenTextFileReader(FileName_)
         Else
-AnsiOku:       Return My.Computer.FileSystem.OpenTextFileReader(FileName_, System.Text.Encoding.Default)
+AnsiOku:    Return My.Computer.FileSystem.OpenTextFileReader(FileName_, System.Text.Encoding.Default)
         End If
     End Function
 
